@@ -1,0 +1,18 @@
+Module Fnv1aHasher
+    ''' <summary>
+    ''' Calculates the 32-bit FNV-1a hash of a string.
+    ''' </summary>
+    ''' <param name="InputSource">String to hash</param>
+    ''' <returns>unsigned int : Hash</returns>
+    Friend Function ComputeHash(InputSource As String) As UInt32
+        Dim FVA As UInt32 = 2166136261UI
+        ' Nothing hashes the same as an empty string.
+        If InputSource IsNot Nothing Then
+            For i As Integer = 0 To InputSource.Length - 1
+                ' Hashes whole UTF-16 code units, not UTF-8 bytes.
+                FVA = (CUInt(AscW(InputSource(i))) Xor FVA) * 16777619UI
+            Next
+        End If
+        Return FVA
+    End Function
+End Module

@@ -1,0 +1,606 @@
+Imports System.IO
+Imports IWshRuntimeLibrary
+
+Partial Public Class SettingsForm
+    Inherits System.Windows.Forms.Form
+
+#Region "Var"
+
+#End Region
+
+#Region "Exit"
+
+    Private Sub HandleFormClosed(sender As Object, e As EventArgs) Handles ButtonExit.Click
+
+        Try
+            ' Unhooking is kept in its own Try so that a failure here cannot skip the hotkey
+            ' release or the closing of the forms.
+            RemoveHandler _mainWindow.ButtonRun.MouseDown, AddressOf RunButtonMouseDown
+            RemoveHandler _mainWindow.ButtonRun.MouseMove, AddressOf RunButtonMouseMove
+            RemoveHandler _mainWindow.ButtonRun.MouseUp, AddressOf RunButtonMouseUp
+            RemoveHandler _mainWindow.ButtonRun.KeyPress, AddressOf RunButtonKeyPress
+            RemoveHandler _optionsForm.ButtonOK.Click, AddressOf SerialOkClick
+
+        Catch ex As Exception
+
+        End Try
+
+        Try
+            ' The hotkey is released before the forms close, using the same id that WndProc
+            ' checks.
+            Messages.ReleaseHotKey(State.Level)
+            _optionsForm.Close()
+            _mainWindow.Close()
+            ' Because End runs in Finally, the process ends even if one of the Close calls throws.
+            Me.Close()
+        Catch ex As Exception
+        Finally
+            End
+        End Try
+
+    End Sub
+
+#End Region
+
+#Region "Form KeyDown"
+
+    Private Sub HandleKeyDown(sender As Object, e As KeyEventArgs) Handles Me.KeyDown
+
+        ' Escape restores the saved settings, and Return applies them and runs.
+        If e.KeyCode = Keys.Escape Then
+            RestoreSettings(Nothing, Nothing)
+        ElseIf e.KeyCode = Keys.Return Then
+            Call ApplyAndRun(Nothing, Nothing)
+        End If
+
+    End Sub
+
+#End Region
+
+#Region "Menu Items"
+
+    Private Sub HandleRun(ByVal sender As Object, ByVal e As EventArgs)
+
+        Dim tmp = DirectCast(sender, KeyAwareMenuItem)
+
+        Try
+
+            '_____ボタンをnoramlに表示_____ボタンをnoramlに表示_________________
+            If BackupSettings.ShowMode = 1 Then
+                NotifyIconTray.Icon = Resources2.Normal
+            Else
+                _mainWindow.ButtonRun.BackgroundImage = Resources2.Normal.ToBitmap()
+            End If
+
+            MouseBtnStatus()
+
+            ' With AutoClose False the menu stays open until it is closed in code.
+            ProgramMenu = New ContextMenuStrip
+            ProgramMenu.AutoClose = False
+
+            '_____フォント_____フォント_________________________________________
+            If Application.CurrentInputLanguage.Culture.TwoLetterISOLanguageName = "ja" Then
+                ProgramMenu.Font = New Font(ProgramMenu.Font.Name, BackupSettings.FontSize)
+            End If
+
+            '_____テーマカラーの設定_____
+            If BackupSettings.DarkModeFlag = False Then
+                ProgramMenu.BackColor = SystemColors.Control
+                ProgramMenu.ForeColor = SystemColors.ControlText
+                ProgramMenu.Renderer = Nothing
+            Else
+                ProgramMenu.BackColor = _highlightColor
+                ProgramMenu.ForeColor = SystemColors.HighlightText
+                ProgramMenu.Renderer = New MenuRenderer
+            End If
+
+            TrayContextMenu.ShowImageMargin = True
+            TrayContextMenu.ShowCheckMargin = False
+
+            ' If PressedButtons is neither Right nor Left, nothing is launched, but the Finally
+            ' block still resets the state.
+            If State.PressedButtons = MouseButtons.Right Then
+                '_____開く_____開く_________________________________________________
+                EditItem = New KeyAwareMenuItem
+                EditItem.Image = tmp.Image
+                EditItem.Text = App.GetMessage(1)
+                EditItem.ToolTipText = tmp.ToolTipText
+
+                If BackupSettings.DarkModeFlag = False Then
+                    EditItem.BackColor = SystemColors.Control
+                    EditItem.ForeColor = SystemColors.ControlText
+                Else
+                    EditItem.BackColor = _highlightColor
+                    EditItem.ForeColor = SystemColors.HighlightText
+                End If
+
+                AddHandler EditItem.Click, AddressOf EditTarget
+                ProgramMenu.Items.Add(EditItem)
+
+                '_____プロパティ_____プロパティ_____________________________________
+                ActionMenuItems.LabelTargetExe.Text = tmp.ToolTipText
+
+                RunAsAdminItem = New KeyAwareMenuItem
+                RunAsAdminItem.Image = tmp.Image
+                RunAsAdminItem.Text = App.GetMessage(2)
+                RunAsAdminItem.ToolTipText = tmp.ToolTipText
+
+                If BackupSettings.DarkModeFlag = False Then
+                    RunAsAdminItem.BackColor = SystemColors.Control
+                    RunAsAdminItem.ForeColor = SystemColors.ControlText
+                Else
+                    RunAsAdminItem.BackColor = _highlightColor
+                    RunAsAdminItem.ForeColor = SystemColors.HighlightText
+                End If
+
+                AddHandler RunAsAdminItem.Click, AddressOf RunAsAdministrator
+                ProgramMenu.Items.Add(RunAsAdminItem)
+
+                '_____ショートカットの先のフォルダを開く___________________________
+                If LCase(System.IO.Path.GetExtension(tmp.ToolTipText)) = ".lnk" Then
+                    OpenFolderItem = New KeyAwareMenuItem
+                    OpenFolderItem.Image = tmp.Image
+                    OpenFolderItem.Text = App.GetMessage(3)
+                    OpenFolderItem.ToolTipText = tmp.ToolTipText
+                    If BackupSettings.DarkModeFlag = False Then
+                        OpenFolderItem.BackColor = SystemColors.Control
+                        OpenFolderItem.ForeColor = SystemColors.ControlText
+                    Else
+                        OpenFolderItem.BackColor = _highlightColor
+                        OpenFolderItem.ForeColor = SystemColors.HighlightText
+                    End If
+
+                    AddHandler OpenFolderItem.Click, AddressOf OpenContainingFolder
+                    ProgramMenu.Items.Add(OpenFolderItem)
+                End If
+
+                ProgramMenu.Show(MousePosition)
+                ProgramMenu.Focus()
+                ' Items(0) always exists here, because EditItem is added first in this branch.
+                ProgramMenu.Items(0).Select()
+                ProgramMenu.BackColor = SystemColors.Control
+                ProgramMenu.ForeColor = SystemColors.ControlText
+
+            ElseIf State.PressedButtons = MouseButtons.Left Then
+                If LCase(System.IO.Path.GetExtension(tmp.ToolTipText)) = ".lnk" Then
+                    Dim wshell As New WshShell
+
+                    Dim sc1 As IWshShortcut
+                    Dim RunPath = ""
+                    Dim Path1 = ""
+
+                    sc1 = wshell.CreateShortcut(tmp.ToolTipText)
+                    ' A shortcut with an empty TargetPath is started as the .lnk itself.
+                    If String.IsNullOrEmpty(sc1.TargetPath) Then
+                        RunPath = tmp.ToolTipText
+                    Else
+                        If File.Exists(sc1.TargetPath) Then
+                            RunPath = tmp.ToolTipText
+                        Else
+                            ' When the shortcut target is missing, the " (x86)" part is dropped
+                            ' and the path is tried again. For example, "C:\Program Files
+                            ' (x86)\X\x.exe" becomes "C:\Program Files\X\x.exe". If that file
+                            ' exists it is run directly. If it is an existing folder, the .lnk is
+                            ' run instead. Otherwise the launch fails.
+                            Path1 = Replace(sc1.TargetPath, " (x86)", "")
+                            If File.Exists(Path1) = False Then
+                                If Directory.Exists(Path1) Then
+                                    RunPath = tmp.ToolTipText
+                                Else
+                                    Throw New FileNotFoundException
+                                End If
+                            Else
+                                RunPath = Path1
+                            End If
+                        End If
+                    End If
+
+                    Process.Start(RunPath)
+                Else
+                    If File.Exists(tmp.ToolTipText) = False Then
+                        If Directory.Exists(tmp.ToolTipText) = False Then
+                            Throw New FileNotFoundException
+                        End If
+                    End If
+                    Process.Start(tmp.ToolTipText)
+                End If
+            End If
+
+        Catch ex As Exception
+
+            Messages.ShowError(ex.Message, MessageBoxIcon.Error)
+            Err.Clear()
+
+        Finally
+            ' Clearing IsPressed and closing the tray menu even after an error means the next
+            ' hotkey opens the menu instead of closing it.
+            State.IsPressed = False
+            TrayContextMenu.Close()
+        End Try
+
+        '_____Menuクリック有_____
+        State.IsMouseDown = True
+
+    End Sub
+
+    Private Sub HandleRunMouseDown(sender As System.Object, e As System.Windows.Forms.MouseEventArgs)
+        ' キーを離した状態にする
+        Call MouseBtnStatus()
+
+        ' ボタンの種類により
+        If e.Button = MouseButtons.Right Then
+            ' HandleRun reads this value to choose between the action menu (right) and launching
+            ' (left).
+            State.PressedButtons = MouseButtons.Right
+        ElseIf e.Button = MouseButtons.Left Then
+            State.PressedButtons = MouseButtons.Left
+        End If
+    End Sub
+
+    Private Sub EditTarget(sender As Object, e As EventArgs)
+
+
+        ' キーを離した状態にする
+        Call MouseBtnStatus()
+
+        ' The dialog is set topmost before it is shown modally over this form.
+        ActionMenuItems.TopMost = True
+
+        ' 開く
+        If ActionMenuItems.ShowDialog(Me) = DialogResult.OK Then
+            ' 実行中のアプリケーションを起動するパスに変換します
+            Dim RunTime As String
+            Try
+                '_____ショートカットの場合_____
+                If LCase(System.IO.Path.GetExtension(ActionMenuItems.LabelTargetExe.Text)) = ".lnk" Then
+                    ' ショートカットを起動する
+                    Dim wshell As New WshShell
+                    Dim sc1 As IWshShortcut
+                    Dim RunPath = ""
+                    Dim Path1 = ""
+
+                    sc1 = wshell.CreateShortcut(ActionMenuItems.LabelTargetExe.Text)
+                    RunPath = sc1.TargetPath
+
+                    If String.IsNullOrEmpty(RunPath) Then
+                        ' 空白の場合はショートカットのパス
+                        RunTime = ActionMenuItems.LabelTargetExe.Text
+                    Else
+                        If File.Exists(RunPath) Then
+                            ' 存在する場合はショートカットのパス
+                            RunTime = ActionMenuItems.LabelTargetExe.Text
+                        Else
+                            ' 存在しない場合は (x86) を取り除く
+                            Path1 = Replace(RunPath, " (x86)", "")
+                            If File.Exists(Path1) = False Then
+                                If Directory.Exists(Path1) Then
+                                    RunTime = ActionMenuItems.LabelTargetExe.Text
+                                Else
+                                    Throw New FileNotFoundException
+                                End If
+                            Else
+                                RunTime = Path1
+                            End If
+                        End If
+                    End If
+                Else
+                    '_____ショートカット以外_____
+                    RunTime = ActionMenuItems.LabelTargetExe.Text
+                    If File.Exists(RunTime) = False Then
+                        If Directory.Exists(RunTime) = False Then
+                            Throw New FileNotFoundException
+                        End If
+                    End If
+                End If
+
+                ' The dialog's parameters are passed as arguments. When the .lnk itself is
+                ' started, they go to the shortcut rather than to a resolved target.
+                Process.Start(RunTime, ActionMenuItems.TextBoxParam.Text)
+            Catch ex As Exception
+                Messages.ShowError(ex.Message, MessageBoxIcon.Warning)
+            End Try
+        End If
+
+    End Sub
+
+    Private Sub RunAsAdministrator(sender As Object, e As EventArgs)
+
+        Dim psi As New ProcessStartInfo
+        Dim tmp = DirectCast(sender, ToolStripMenuItem)
+        Dim tmpresult, LastFolder As String
+        Dim ItemLength = 0
+        Dim ExceptApp = False
+
+        Try
+            '_____ボタンをnoramlに表示_____ボタンをnoramlに表示______________
+            Call MouseBtnStatus()
+
+            '_____実行中のアプリケーションを起動するパスに変換_____
+            If LCase(System.IO.Path.GetExtension(tmp.ToolTipText)) = ".lnk" Then
+                ' ショートカットを起動する
+                Dim wshell As New WshShell
+                Dim sc1 As IWshShortcut
+                Dim RunPath = ""
+                Dim Path1 = ""
+
+                sc1 = wshell.CreateShortcut(tmp.ToolTipText)
+                RunPath = sc1.TargetPath
+
+                If String.IsNullOrEmpty(RunPath) Then
+                    tmpresult = tmp.ToolTipText
+                Else
+                    If File.Exists(RunPath) Then
+                        tmpresult = tmp.ToolTipText
+                    Else
+                        Path1 = Replace(RunPath, " (x86)", "")
+                        If File.Exists(Path1) = False Then
+                            If Directory.Exists(Path1) Then
+                                tmpresult = tmp.ToolTipText
+                            Else
+                                Throw New FileNotFoundException
+                            End If
+                        Else
+                            tmpresult = Path1
+                        End If
+                    End If
+                End If
+            Else
+                tmpresult = tmp.ToolTipText
+                If File.Exists(tmpresult) = False Then
+                    If Directory.Exists(tmpresult) = False Then
+                        Throw New FileNotFoundException
+                    End If
+                End If
+            End If
+
+            ' If the process cannot be started, an error dialog owned by this form is shown.
+            psi.ErrorDialog = True
+            psi.ErrorDialogParentHandle = Me.Handle
+
+            ' 管理者権限で実行
+            psi.UseShellExecute = True
+            ' The runas verb is honored only when UseShellExecute is True.
+            psi.Verb = "runas"
+
+            '_____拡張子chk_____
+            ItemLength = (tmpresult.Length - tmpresult.LastIndexOf(".exe"))
+            ' The extension test works as Length minus LastIndexOf. For "C:\a\b.exe" that is 10 -
+            ' 6 = 4, so a result of exactly 4 means the path ends in that extension. The match is
+            ' case-sensitive, so "B.EXE" does not count here.
+            If ItemLength = 4 Then ExceptApp = True
+            ItemLength = (tmpresult.Length - tmpresult.LastIndexOf(".com"))
+            If ItemLength = 4 Then ExceptApp = True
+            ItemLength = (tmpresult.Length - tmpresult.LastIndexOf(".msi"))
+            If ItemLength = 4 Then ExceptApp = True
+            ItemLength = (tmpresult.Length - tmpresult.LastIndexOf(".lnk"))
+            If ItemLength = 4 Then ExceptApp = True
+            ItemLength = (tmpresult.Length - tmpresult.LastIndexOf(".scr"))
+            If ItemLength = 4 Then ExceptApp = True
+            ItemLength = (tmpresult.Length - tmpresult.LastIndexOf(".url"))
+            If ItemLength = 4 Then ExceptApp = True
+            ItemLength = (tmpresult.Length - tmpresult.LastIndexOf(".msc"))
+            If ItemLength = 4 Then ExceptApp = True
+            ItemLength = (tmpresult.Length - tmpresult.LastIndexOf(".cpl"))
+            If ItemLength = 4 Then ExceptApp = True
+
+            '_____拡張子以外_____
+            If ExceptApp = False Then
+                LastFolder = DisplayOption.GetAssociatedProgramPath(tmpresult)
+                ' Only the file name of the associated program is used here, not its full path.
+                psi.FileName = Path.GetFileName(LastFolder)
+                '_____ファイル・フォルダを引数に指定_____
+                psi.Arguments = tmpresult
+            Else
+                psi.FileName = tmpresult
+            End If
+
+            Process.Start(psi)
+
+        Catch ex As Exception
+            Messages.ShowError(ex.Message, MessageBoxIcon.Warning)
+
+        End Try
+
+    End Sub
+
+    Private Sub OpenContainingFolder(sender As Object, e As EventArgs)
+
+        Dim tmp = DirectCast(sender, ToolStripMenuItem)
+        Try
+
+            '_____ボタンをnoramlに表示_____ボタンをnoramlに表示________________
+            Call MouseBtnStatus()
+            Dim RunPath As String
+
+            Dim wshell As New WshShell
+            Dim sc1 As IWshShortcut = wshell.CreateShortcut(tmp.ToolTipText)
+            Dim TargetPath As String = sc1.TargetPath
+
+            ' With an empty target, the folder opened is the one holding the .lnk. Otherwise it is
+            ' the folder of the target, after the same " (x86)" retry used for launching.
+            If String.IsNullOrEmpty(TargetPath) Then
+                RunPath = tmp.ToolTipText
+            Else
+                If File.Exists(TargetPath) Then
+                    ' 存在する場合はそのまま
+                    RunPath = TargetPath
+                Else
+                    ' 存在しない場合は (x86) を取り除く
+                    RunPath = Replace(TargetPath, " (x86)", "")
+                    If File.Exists(RunPath) = False Then
+                        If Directory.Exists(RunPath) = False Then
+                            Throw New FileNotFoundException
+                        End If
+                    End If
+                End If
+            End If
+
+            ' ファイルを取り除く
+            RunPath = Path.GetDirectoryName(RunPath)
+            If Directory.Exists(RunPath) Then
+                Process.Start(RunPath)
+            Else
+                Throw New DirectoryNotFoundException
+            End If
+
+        Catch ex As Exception
+            Messages.ShowError(ex.Message, MessageBoxIcon.Warning)
+        End Try
+
+    End Sub
+
+#End Region
+
+#Region "IDhot key"
+
+    Protected Overrides Sub WndProc(ByRef m As Message)
+
+        Dim hwnd As IntPtr
+        Try
+            ' &H312 is WM_HOTKEY. WParam carries the hotkey id, which must match the State.Level
+            ' id that HandleFormClosed releases.
+            If m.Msg = &H312 And m.WParam.ToInt64 = State.Level Then
+                Call MouseBtnStatus()
+
+                State.LastButtons = MouseButtons.Left
+                State.AnchorPoint = _mainWindow.Location
+
+                ' While IsDragging is True the menu is mid-opening, so a hotkey arriving then
+                ' closes the menu instead of opening it again.
+                If State.IsDragging = True Then
+                    ''_____ボタンをnoramlに戻す_____ボタンをnoramlに戻す______________
+                    If BackupSettings.ShowMode = 1 Then
+                        NotifyIconTray.Icon = Resources2.Normal
+                    Else
+                        _mainWindow.ButtonRun.BackgroundImage = Resources2.Normal.ToBitmap()
+                    End If
+                    State.IsHovering = True
+                    ' 閉じる
+                    TrayContextMenu.Close()
+                Else
+                    ' IsPressed makes the hotkey a toggle: False opens the menu and sets it True;
+                    ' True closes the menu and clears it.
+                    If State.IsPressed = False Then
+                        ''_____ボタンをwaitに戻す_____ボタンをwaitに戻す______________
+                        If BackupSettings.ShowMode = 1 Then
+                            NotifyIconTray.Icon = Resources2.Run
+                        Else
+                            _mainWindow.ButtonRun.BackgroundImage = Resources2.Run.ToBitmap()
+                        End If
+                        State.IsHovering = False
+
+                        State.IsPressed = True
+
+                        State.IsDragging = True
+                        ' 表示
+                        Me.Activate()
+
+                        NativeMethods.CloseMenuWindow(hwnd)
+
+                        ' The menu is shown directly only in cache mode before State.IsLoaded is
+                        ' set. Every other case goes through App.ResetMenu.
+                        If BackupSettings.CacheModeFlag = True And State.IsLoaded = False Then
+                            State.IsMouseDown = False
+                            State.PressedButtons = MouseButtons.None
+                            '_____リサイズ_____
+                            ActionMenuItems.Size = New Size(CInt(Screen.FromPoint(MousePosition).Bounds.Width / 3), CInt(Screen.FromPoint(MousePosition).Bounds.Height / 5))
+                            TrayContextMenu.Show(MousePosition)
+                        Else
+                            App.ResetMenu()
+                        End If
+
+                        '_____フォーカスをmenuにsetfocus_____フォーカスをmenuにsetfocus____
+                        TrayContextMenu.Focus()
+                        ' Selecting the first item lets the keyboard handlers act on it right
+                        ' away.
+                        TrayContextMenu.Items(0).Select()
+                        TrayContextMenu.BackColor = SystemColors.Control
+                        TrayContextMenu.ForeColor = SystemColors.ControlText
+
+                        State.IsDragging = False
+                        If BackupSettings.ShowMode = 1 Then
+                            NotifyIconTray.Icon = Resources2.Wait
+                        Else
+                            _mainWindow.ButtonRun.BackgroundImage = Resources2.Wait.ToBitmap()
+                        End If
+                    Else
+                        ' 閉じる
+                        TrayContextMenu.Close()
+                        State.IsPressed = False
+                        ''_____ボタンののアイコンを元に戻す_____
+                        If BackupSettings.ShowMode = 1 Then
+                            NotifyIconTray.Icon = Resources2.Normal
+                        Else
+                            _mainWindow.ButtonRun.BackgroundImage = Resources2.Normal.ToBitmap()
+                        End If
+                    End If
+                End If
+
+                State.LastButtons = MouseButtons.None
+            End If
+        Catch ex As Exception
+        Finally
+            ' This runs in Finally so every message still reaches default processing, even when
+            ' the hotkey handling throws.
+            MyBase.WndProc(m)
+        End Try
+
+    End Sub
+
+#End Region
+
+#Region "Menu Event"
+
+    Private Sub HandleMenuClosing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles TrayContextMenu.Opening
+        ' Focus is set as the menu opens so key presses reach it.
+        Try
+            ' キーのフォーカスをセット
+            TrayContextMenu.Focus()
+        Catch ex As Exception
+        End Try
+    End Sub
+
+    Private Sub HandleMenuKeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+        Try
+            Dim Vmi As Integer = 0
+            Dim i1 As KeyAwareMenuItem = TryCast(sender, KeyAwareMenuItem)
+            ' Keys are handled only for the item that is currently selected.
+            If Not IsNothing(i1) AndAlso i1.Selected Then
+                Vmi = GetMItem(i1)
+
+                Select Case e.KeyData
+                    ' The Apps key and Shift+F10 act as a right-click, and Enter acts as a
+                    ' left-click. PressedButtons has to be set before HandleRun, because HandleRun
+                    ' branches on it.
+                    Case Keys.Apps, Keys.Shift Or Keys.F10
+                        '_____MenuのhwndとPIDの取得_____
+                        Dim hwnd As IntPtr
+                        Dim getPID As Integer
+                        Dim CheckProcess As System.Diagnostics.Process
+                        NativeMethods.GetMenuProcessId(hwnd, getPID)
+                        CheckProcess = System.Diagnostics.Process.GetProcessById(getPID)
+
+                        ' The menu window is closed only when it belongs to a process with this
+                        ' application's name, so another program's menu is left open.
+                        If CheckProcess.ProcessName.Equals(Application.ProductName) Then
+                            NativeMethods.CloseMenuWindow(hwnd)
+                        End If
+
+                        State.PressedButtons = MouseButtons.Right
+                        HandleRun(sender, Nothing)
+
+                    Case Keys.Enter
+                        State.PressedButtons = MouseButtons.Left
+                        HandleRun(sender, Nothing)
+
+                End Select
+
+            End If
+
+        Catch ex As Exception
+        End Try
+    End Sub
+
+#End Region
+
+End Class
