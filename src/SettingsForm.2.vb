@@ -7,7 +7,7 @@ Partial Public Class SettingsForm
         Dim ErrMessage As New Dictionary(Of String, String)()
         Try
 
-            Messages = New MessageHelper(Me)
+            Messages = New AppHelper(Me)
             App = New MenuConfig(Me)
 
             DisplayOption = New AssociatedProgramLocator
@@ -18,8 +18,8 @@ Partial Public Class SettingsForm
             App.InitRuntimeState(State)
 
             App.ResetHandler = New InputHook(AddressOf RebuildMenu)
-            App.ShowHandler = New CallbackHandler(AddressOf ShowCallback)
-            App.RefreshHandler = New NotifyHandler(AddressOf RefreshCallback)
+            App.ShowHandler = New CallbackHandler(AddressOf cmEncodeItem)
+            App.RefreshHandler = New NotifyHandler(AddressOf cmValidateSerialNum)
 
             _darkModeEnabled = True
 
@@ -27,7 +27,7 @@ Partial Public Class SettingsForm
 
             Text = Application.ProductName + " Ver" + Application.ProductVersion
 
-            Choice_Language()
+            ShowHelp()
             Icon = Resources2.Wait
 
             '初期値の設定
@@ -52,7 +52,7 @@ Partial Public Class SettingsForm
 
             NotifyIconTray.Icon = Resources2.Normal
 
-            _mainWindow.ApplyScale(State.ScaleFactor)
+            _mainWindow.ApplyScale(State.Scale)
 
             AddHandler _mainWindow.ButtonRun.MouseDown, AddressOf RunButtonMouseDown
 
@@ -94,7 +94,7 @@ Partial Public Class SettingsForm
             End If
 
             '重要、頻繁に使う設定ファイルの値をいれておく
-            If Not Messages.TryReadSettings(State.SettingsPath, ErrMessage, True) Then
+            If Not Messages.TryReadSettings(State.SettingsFilePath, ErrMessage, True) Then
                 Messages.ShowMessage(App.GetMessage(301), MessageBoxIcon.Exclamation)
             Else
                 App.CopySettings(App.LoadSettings(ErrMessage), BackupSettings)
@@ -103,9 +103,9 @@ Partial Public Class SettingsForm
             ' Serial gets a copy of the settings whether or not the file was read.
             App.CopySettings(BackupSettings, Serial)
 
-            ' The single-copy check must come after the settings load because MultiProcess comes
+            ' The single-copy check must come after the settings load because MultiProcFlag comes
             ' from the file.
-            If Not BackupSettings.MultiProcess Then
+            If Not BackupSettings.MultiProcFlag Then
                 ' The count includes this process, so more than one means another copy is already
                 ' running; End then stops the whole process at once.
                 If Process.GetProcessesByName(Process.GetCurrentProcess.ProcessName).Length > 1 Then
@@ -152,17 +152,17 @@ Partial Public Class SettingsForm
             NotifyIconTray.Icon = Resources2.Run
 
             '**************************************
-            State.CancelRequested = False
+            State.IsHovering = False
 
-            State.MenuOpen = True
+            State.IsPressed = True
 
-            State.Building = True
+            State.IsDragging = True
 
             App.ResetMenu()
 
-            State.Building = False
+            State.IsDragging = False
 
-            State.MenuOpen = False
+            State.IsPressed = False
 
             TrayContextMenu.Close()
 
@@ -188,18 +188,18 @@ Partial Public Class SettingsForm
             ' The current button state is read instead of the event data; only left and right
             ' presses are handled.
             If Control.MouseButtons = MouseButtons.Left Then
-                State.PressedButton = MouseButtons.Left
+                State.LastButtons = MouseButtons.Left
 
-                State.DragStart.X = _mainWindow.Location.X
-                State.DragStart.Y = _mainWindow.Location.Y
+                State.AnchorPoint.X = _mainWindow.Location.X
+                State.AnchorPoint.Y = _mainWindow.Location.Y
             ElseIf Control.MouseButtons = MouseButtons.Right Then
-                Messages.PrepareKeyDialog(State.KeyDialogState)
+                Messages.ReleaseHotKey(State.Level)
 
-                DisplaySettings(BackupSettings)
+                ShowSettings(BackupSettings)
 
-                ' SettingsVisible must be set before Show, because the Activated handler sets
+                ' IsActive must be set before Show, because the Activated handler sets
                 ' Visible from it.
-                State.SettingsVisible = True
+                State.IsActive = True
                 Me.TopMost = True
                 TextBoxShortCutKey.Text = BackupSettings.ShortCutKey
                 Show()
@@ -239,49 +239,49 @@ Partial Public Class SettingsForm
             If sc.Bounds.Height < sc.Bounds.Width Then
                 ' The tolerance is 1.5% of the screen's shorter side, e.g. 1920x1080 gives
                 ' CInt(16.2) = 16 pixels each way.
-                State.ClickTolerance.X = CInt(sc.Bounds.Height * 0.015)
-                State.ClickTolerance.Y = CInt(sc.Bounds.Height * 0.015)
+                State.DragOrigin.X = CInt(sc.Bounds.Height * 0.015)
+                State.DragOrigin.Y = CInt(sc.Bounds.Height * 0.015)
             Else
-                State.ClickTolerance.X = CInt(sc.Bounds.Width * 0.015)
-                State.ClickTolerance.Y = CInt(sc.Bounds.Width * 0.015)
+                State.DragOrigin.X = CInt(sc.Bounds.Width * 0.015)
+                State.DragOrigin.Y = CInt(sc.Bounds.Width * 0.015)
             End If
 
             ' Within the tolerance the press counts as a click, not a drag, so the window snaps
             ' back to where it started and the menu logic runs; beyond it the move is kept as a
             ' drag.
-            If Math.Abs(_mainWindow.Location.X - State.DragStart.X) <= State.ClickTolerance.X And _
-                Math.Abs(_mainWindow.Location.Y - State.DragStart.Y) <= State.ClickTolerance.Y Then
+            If Math.Abs(_mainWindow.Location.X - State.AnchorPoint.X) <= State.DragOrigin.X And _
+                Math.Abs(_mainWindow.Location.Y - State.AnchorPoint.Y) <= State.DragOrigin.Y Then
 
-                _mainWindow.Location = New Point(State.DragStart.X, State.DragStart.Y)
+                _mainWindow.Location = New Point(State.AnchorPoint.X, State.AnchorPoint.Y)
 
-                If State.PressedButton = MouseButtons.Left Then
+                If State.LastButtons = MouseButtons.Left Then
 
-                    ' A press while the menu is still being built only raises CancelRequested and
+                    ' A press while the menu is still being built only raises IsHovering and
                     ' closes the menu; it never starts a second build.
-                    If State.Building Then
+                    If State.IsDragging Then
                         _mainWindow.ButtonRun.BackgroundImage = Resources2.Normal.ToBitmap()
 
-                        State.CancelRequested = True
+                        State.IsHovering = True
 
                         TrayContextMenu.Close()
 
                     Else
-                        ' MenuOpen makes the button a toggle: the first click builds and shows the
+                        ' IsPressed makes the button a toggle: the first click builds and shows the
                         ' menu, the next one closes it.
-                        If Not State.MenuOpen Then
+                        If Not State.IsPressed Then
                             _mainWindow.ButtonRun.BackgroundImage = Resources2.Run.ToBitmap()
 
-                            State.CancelRequested = False
+                            State.IsHovering = False
 
-                            State.MenuOpen = True
+                            State.IsPressed = True
 
-                            State.Building = True
+                            State.IsDragging = True
 
-                            If BackupSettings.PopupAtCursor And Not State.MenuExpired Then
+                            If BackupSettings.CacheModeFlag And Not State.IsLoaded Then
 
-                                State.Verified = False
+                                State.IsMouseDown = False
 
-                                State.ShowTrigger = MouseButtons.None
+                                State.PressedButtons = MouseButtons.None
 
                                 ' The input window gets a third of the width and a fifth of the
                                 ' height of the screen under the cursor, e.g. 1920x1080 gives
@@ -296,7 +296,7 @@ Partial Public Class SettingsForm
                             TrayContextMenu.BackColor = SystemColors.Control
                             TrayContextMenu.ForeColor = SystemColors.ControlText
 
-                            State.Building = False
+                            State.IsDragging = False
 
                             _mainWindow.ButtonRun.BackgroundImage = Resources2.Wait.ToBitmap()
 
@@ -304,7 +304,7 @@ Partial Public Class SettingsForm
 
                             TrayContextMenu.Close()
 
-                            State.MenuOpen = False
+                            State.IsPressed = False
 
                             _mainWindow.ButtonRun.BackgroundImage = Resources2.Normal.ToBitmap()
 
@@ -317,21 +317,21 @@ Partial Public Class SettingsForm
 
                 ' After a real drag the cursor position becomes both the next drag start and the
                 ' saved launcher position in Serial.
-                State.DragStart.X = Control.MousePosition.X
+                State.AnchorPoint.X = Control.MousePosition.X
 
-                State.DragStart.Y = Control.MousePosition.Y
+                State.AnchorPoint.Y = Control.MousePosition.Y
 
-                Serial.LauncherX = Control.MousePosition.X
-                Serial.LauncherY = Control.MousePosition.Y
+                Serial.IconPointX = Control.MousePosition.X
+                Serial.IconPointY = Control.MousePosition.Y
 
             End If
 
         Catch ex As Exception
             Messages.ShowMessage(ex.Message, MessageBoxIcon.Hand)
         Finally
-            ' PressedButton is cleared on every exit, so a later release without a fresh left
+            ' LastButtons is cleared on every exit, so a later release without a fresh left
             ' press cannot open the menu.
-            State.PressedButton = MouseButtons.None
+            State.LastButtons = MouseButtons.None
             _mainWindow.Refresh()
         End Try
 
@@ -343,29 +343,29 @@ Partial Public Class SettingsForm
             ' position.
             If e.KeyChar = Space(1) Then
                 FormShowPosition()
-                State.DragStart = _mainWindow.Location
-                If State.Building Then
+                State.AnchorPoint = _mainWindow.Location
+                If State.IsDragging Then
                     _mainWindow.ButtonRun.BackgroundImage = Resources2.Normal.ToBitmap()
 
-                    State.CancelRequested = True
+                    State.IsHovering = True
 
                     TrayContextMenu.Close()
 
                 Else
-                    If Not State.MenuOpen Then
+                    If Not State.IsPressed Then
                         _mainWindow.ButtonRun.BackgroundImage = Resources2.Run.ToBitmap()
 
-                        State.CancelRequested = False
+                        State.IsHovering = False
 
-                        State.MenuOpen = True
+                        State.IsPressed = True
 
-                        State.Building = True
+                        State.IsDragging = True
 
-                        If BackupSettings.PopupAtCursor And Not State.MenuExpired Then
+                        If BackupSettings.CacheModeFlag And Not State.IsLoaded Then
 
-                            State.Verified = False
+                            State.IsMouseDown = False
 
-                            State.ShowTrigger = MouseButtons.None
+                            State.PressedButtons = MouseButtons.None
 
                             ActionMenuItems.Size = New Size(CInt(Screen.FromPoint(Control.MousePosition).Bounds.Width / 3), CInt(Screen.FromPoint(Control.MousePosition).Bounds.Height / 5))
 
@@ -384,7 +384,7 @@ Partial Public Class SettingsForm
                         TrayContextMenu.BackColor = SystemColors.Control
                         TrayContextMenu.ForeColor = SystemColors.ControlText
 
-                        State.Building = False
+                        State.IsDragging = False
 
                         _mainWindow.ButtonRun.BackgroundImage = Resources2.Wait.ToBitmap()
 
@@ -392,7 +392,7 @@ Partial Public Class SettingsForm
 
                         TrayContextMenu.Close()
 
-                        State.MenuOpen = False
+                        State.IsPressed = False
 
                         _mainWindow.ButtonRun.BackgroundImage = Resources2.Normal.ToBitmap()
 
@@ -403,25 +403,32 @@ Partial Public Class SettingsForm
         Catch ex As Exception
             Messages.ShowMessage(ex.Message, MessageBoxIcon.Hand)
         Finally
-            State.PressedButton = MouseButtons.None
+            State.LastButtons = MouseButtons.None
             _mainWindow.Refresh()
         End Try
 
     End Sub
 
+    '******************************************************************
+    Private Sub FormShowPosition()
+        ' The settings window moves to the centre of the working area of the launcher's screen.
+        Dim area As Rectangle = Screen.FromControl(_mainWindow).WorkingArea
+        Location = New Point(area.Left + (area.Width - Width) \ 2, area.Top + (area.Height - Height) \ 2)
+    End Sub
+
     Private Sub SerialOkClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
 
-        State.SerialInput = _optionsForm.TextBoxSerial.Text
+        State.InputBuffer = _optionsForm.TextBoxSerial.Text
 
-        If Not String.IsNullOrEmpty(State.SerialInput) Then
+        If Not String.IsNullOrEmpty(State.InputBuffer) Then
 
             App.InvokeShow()
 
-            If Not String.IsNullOrEmpty(Serial.LicenseKey) And Not String.IsNullOrEmpty(Serial.LicenseOwner) Then
+            If Not String.IsNullOrEmpty(Serial.SerialId) And Not String.IsNullOrEmpty(Serial.SerialPs) Then
                 App.InvokeRefresh()
             End If
-            ' The 777 message appears only when LicenseCode is exactly seven characters long.
-            If State.LicenseCode.Length = 7 Then
+            ' The 777 message appears only when Buffer is exactly seven bytes long.
+            If State.Buffer.Length = 7 Then
                 Messages.ShowMessage(App.GetMessage(777), MessageBoxIcon.Information)
 
             End If
@@ -438,9 +445,9 @@ Partial Public Class SettingsForm
     '******************************************************************
     Private Sub RestoreWindow(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Activated
 
-        ' On each activation visibility follows SettingsVisible, and TopMost, set to bring the
+        ' On each activation visibility follows IsActive, and TopMost, set to bring the
         ' window forward, is dropped again.
-        Visible = State.SettingsVisible
+        Visible = State.IsActive
 
         If TopMost Then
             TopMost = False

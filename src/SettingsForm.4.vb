@@ -208,7 +208,7 @@ Partial Public Class SettingsForm
 
         Catch ex As Exception
 
-            Messages.ShowError(ex.Message, MessageBoxIcon.Error)
+            Messages.ShowMessage(ex.Message, MessageBoxIcon.Error)
             Err.Clear()
 
         Finally
@@ -297,7 +297,7 @@ Partial Public Class SettingsForm
                 ' started, they go to the shortcut rather than to a resolved target.
                 Process.Start(RunTime, ActionMenuItems.TextBoxParam.Text)
             Catch ex As Exception
-                Messages.ShowError(ex.Message, MessageBoxIcon.Warning)
+                Messages.ShowMessage(ex.Message, MessageBoxIcon.Warning)
             End Try
         End If
 
@@ -397,7 +397,7 @@ Partial Public Class SettingsForm
             Process.Start(psi)
 
         Catch ex As Exception
-            Messages.ShowError(ex.Message, MessageBoxIcon.Warning)
+            Messages.ShowMessage(ex.Message, MessageBoxIcon.Warning)
 
         End Try
 
@@ -444,7 +444,7 @@ Partial Public Class SettingsForm
             End If
 
         Catch ex As Exception
-            Messages.ShowError(ex.Message, MessageBoxIcon.Warning)
+            Messages.ShowMessage(ex.Message, MessageBoxIcon.Warning)
         End Try
 
     End Sub
@@ -566,7 +566,7 @@ Partial Public Class SettingsForm
             Dim i1 As KeyAwareMenuItem = TryCast(sender, KeyAwareMenuItem)
             ' Keys are handled only for the item that is currently selected.
             If Not IsNothing(i1) AndAlso i1.Selected Then
-                Vmi = GetMItem(i1)
+                Vmi = cmGetIndexOfMenu(i1)
 
                 Select Case e.KeyData
                     ' The Apps key and Shift+F10 act as a right-click, and Enter acts as a

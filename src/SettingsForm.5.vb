@@ -164,11 +164,11 @@ Partial Public Class SettingsForm
 
             ElseIf e.Button = MouseButtons.Right Then
 
-                Messages.PrepareKeyDialog(State.Level)
+                Messages.ReleaseHotKey(State.Level)
 
                 ' Loads the saved settings into the controls before the window is shown, so it
                 ' opens with the stored values.
-                ApplySettings(BackupSettings)
+                ShowSettings(BackupSettings)
 
                 State.IsActive = True
 
@@ -206,7 +206,7 @@ Partial Public Class SettingsForm
             objSW.Dispose()
 
 
-            Call Messages.cmFuncFileString(d, SerialInfoString, True)
+            Call Messages.TryReadSettings(d, SerialInfoString, True)
             Serial.SerialId = SerialInfoString.Item("SerialID")
             Serial.SerialPs = SerialInfoString.Item("SerialPS")
 
@@ -214,7 +214,7 @@ Partial Public Class SettingsForm
 
             Serial.SerialId = ""
             Serial.SerialPs = ""
-            Call Messages.cmMsgBox(App.GetMessage(302), MessageBoxIcon.Exclamation)
+            Call Messages.ShowMessage(App.GetMessage(302), MessageBoxIcon.Exclamation)
 
         End Try
 

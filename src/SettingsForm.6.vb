@@ -31,7 +31,7 @@ Partial Public Class SettingsForm
 				currentFolder = New DirectoryInfo(folderPath)
 				If currentFolder.Exists Then
 
-					If IsExcluded(System.IO.Path.GetFileName(folderPath)) Then Continue For
+					If IsHiddenName(System.IO.Path.GetFileName(folderPath)) Then Continue For
 
 					' Only the key array for the chosen sort grows beside folderPaths, because
 					' Array.Sort needs keys and items of the same length.
@@ -122,7 +122,7 @@ Partial Public Class SettingsForm
 					End If
 
 					If CountOccurrences(BackupSettings.StartPath, folderItem.ToolTipText) < BackupSettings.MenuLevel Then
-						AddSubMenu(folderItem)
+						BuildSubMenu(folderItem)
 					End If
 
 					' The icon size follows the font, so font size 12 gives 17x17 images.
@@ -166,7 +166,7 @@ Partial Public Class SettingsForm
 						If LCase(IO.Path.GetExtension(filePath)) <> ".lnk" Then Continue For
 					End If
 
-					If IsExcluded(System.IO.Path.GetFileName(filePath)) Then Continue For
+					If IsHiddenName(System.IO.Path.GetFileName(filePath)) Then Continue For
 
 					Select Case BackupSettings.FileSort
 						Case 0

@@ -249,7 +249,7 @@ Partial Public Class SettingsForm
             Catch emex As OutOfMemoryException
               ' Out-of-memory ends only the current entry. The message is shown, dragging is
               ' cleared and the loop moves on. Any other exception skips the entry silently.
-              Messages.ShowStatus(App.GetMessage(303), MessageBoxIcon.Error)
+              Messages.ShowMessage(App.GetMessage(303), MessageBoxIcon.Error)
               State.IsDragging = False
             Catch ex As Exception
             End Try
@@ -449,7 +449,7 @@ Partial Public Class SettingsForm
               System.Windows.Forms.Application.DoEvents()
 
             Catch emex As OutOfMemoryException
-              Messages.ShowStatus(App.GetMessage(303), MessageBoxIcon.Error)
+              Messages.ShowMessage(App.GetMessage(303), MessageBoxIcon.Error)
               ' As with folders, out-of-memory skips the entry and clears dragging, and other
               ' exceptions are ignored.
               State.IsDragging = False
@@ -510,7 +510,7 @@ Partial Public Class SettingsForm
     '
     '
     '----------------------------------------------------------
-    Private Sub StopDynamicMenu()
+    Private Sub MouseBtnStatus()
 
       Dim removed As Boolean = False
       Try
@@ -568,7 +568,7 @@ Partial Public Class SettingsForm
 
       Catch ex As Exception
         ' If the status strip fails, the error is shown through Messages instead.
-        Messages.ShowStatus(ex.Message, MessageBoxIcon.Error)
+        Messages.ShowMessage(ex.Message, MessageBoxIcon.Error)
       End Try
 
     End Sub
@@ -621,7 +621,7 @@ Partial Public Class SettingsForm
         ToolTipHelp.SetToolTip(ButtonExit, App.GetMessage(112))
 
       Catch ex As Exception
-        Messages.ShowStatus(ex.Message, MessageBoxIcon.Error)
+        Messages.ShowMessage(ex.Message, MessageBoxIcon.Error)
       End Try
     End Sub
 #End Region
