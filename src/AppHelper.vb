@@ -10,7 +10,7 @@ Friend Class AppHelper
         _form = form
     End Sub
 
-    Friend Function ShowMessage(text As String, icon As MessageBoxIcon, Optional buttons As MessageBoxButtons = MessageBoxButtons.OK) As DialogResult
+    Friend Overridable Function ShowMessage(text As String, icon As MessageBoxIcon, Optional buttons As MessageBoxButtons = MessageBoxButtons.OK) As DialogResult
         Return MessageBox.Show(text, Application.ProductName, buttons, icon)
     End Function
 

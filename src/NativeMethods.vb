@@ -13,17 +13,39 @@ Friend Class NativeMethods
         Public Handle As IntPtr
     End Structure
 
-    Friend Declare Auto Function ExtractIcon Lib "shell32.dll" (hInst As IntPtr, lpszExeFileName As String, nIconIndex As Integer) As IntPtr
-    Friend Declare Auto Function ExtractIconEx Lib "shell32.dll" (lpszFile As String, nIconIndex As Integer, ByRef phiconLarge As IntPtr, ByRef phiconSmall As IntPtr, nIcons As UInteger) As UInteger
-    Friend Declare Auto Function ExtractAssociatedIcon Lib "shell32.dll" (hInst As IntPtr, lpIconPath As String, ByRef lpiIcon As UShort) As IntPtr
-    Friend Declare Function DestroyIcon Lib "user32.dll" (hIcon As IntPtr) As Boolean
-    Friend Declare Function MonitorFromWindow Lib "user32.dll" (hwnd As IntPtr, dwFlags As UInteger) As IntPtr
-    Friend Declare Function GetDpiForMonitor Lib "shcore.dll" (hmonitor As IntPtr, dpiType As Integer, ByRef dpiX As UInteger, ByRef dpiY As UInteger) As Integer
-    Friend Declare Function RegisterHotKey Lib "user32.dll" (hWnd As IntPtr, id As Integer, fsModifiers As UInteger, vk As UInteger) As Boolean
-    Friend Declare Function UnregisterHotKey Lib "user32.dll" (hWnd As IntPtr, id As Integer) As Boolean
-    Private Declare Auto Function FindWindow Lib "user32.dll" (lpClassName As String, lpWindowName As String) As IntPtr
-    Private Declare Function GetWindowThreadProcessId Lib "user32.dll" (hWnd As IntPtr, ByRef lpdwProcessId As Integer) As Integer
-    Private Declare Auto Function PostMessage Lib "user32.dll" (hWnd As IntPtr, Msg As Integer, wParam As IntPtr, lParam As IntPtr) As Boolean
+    <DllImport("shell32.dll", CharSet:=CharSet.Auto)>
+    Friend Shared Function ExtractIcon(hInst As IntPtr, lpszExeFileName As String, nIconIndex As Integer) As IntPtr
+    End Function
+    <DllImport("shell32.dll", CharSet:=CharSet.Auto)>
+    Friend Shared Function ExtractIconEx(lpszFile As String, nIconIndex As Integer, ByRef phiconLarge As IntPtr, ByRef phiconSmall As IntPtr, nIcons As UInteger) As UInteger
+    End Function
+    <DllImport("shell32.dll", CharSet:=CharSet.Auto)>
+    Friend Shared Function ExtractAssociatedIcon(hInst As IntPtr, lpIconPath As String, ByRef lpiIcon As UShort) As IntPtr
+    End Function
+    <DllImport("user32.dll")>
+    Friend Shared Function DestroyIcon(hIcon As IntPtr) As Boolean
+    End Function
+    <DllImport("user32.dll")>
+    Friend Shared Function MonitorFromWindow(hwnd As IntPtr, dwFlags As UInteger) As IntPtr
+    End Function
+    <DllImport("shcore.dll")>
+    Friend Shared Function GetDpiForMonitor(hmonitor As IntPtr, dpiType As Integer, ByRef dpiX As UInteger, ByRef dpiY As UInteger) As Integer
+    End Function
+    <DllImport("user32.dll")>
+    Friend Shared Function RegisterHotKey(hWnd As IntPtr, id As Integer, fsModifiers As UInteger, vk As UInteger) As Boolean
+    End Function
+    <DllImport("user32.dll")>
+    Friend Shared Function UnregisterHotKey(hWnd As IntPtr, id As Integer) As Boolean
+    End Function
+    <DllImport("user32.dll", CharSet:=CharSet.Auto)>
+    Private Shared Function FindWindow(lpClassName As String, lpWindowName As String) As IntPtr
+    End Function
+    <DllImport("user32.dll")>
+    Private Shared Function GetWindowThreadProcessId(hWnd As IntPtr, ByRef lpdwProcessId As Integer) As Integer
+    End Function
+    <DllImport("user32.dll", CharSet:=CharSet.Auto)>
+    Private Shared Function PostMessage(hWnd As IntPtr, Msg As Integer, wParam As IntPtr, lParam As IntPtr) As Boolean
+    End Function
 
     ''' <summary> Finds an open popup menu window and closes it. </summary>
     Friend Shared Sub CloseMenuWindow(ByRef hwnd As IntPtr)
