@@ -486,6 +486,8 @@ Public Class MenuConfig
                     retStr = "Execute with a parameter."
                 Case 2
                     retStr = "Performs as an administrator."
+                Case 3
+                    retStr = "Opens the file location."
                 Case 100
                     retStr = "The short cut is made for the start-up" & Environment.NewLine & "The next time starts automatically."
                 Case 101
