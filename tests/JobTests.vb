@@ -47,7 +47,10 @@ Public Class JobTests
                  Press(Item(form.TrayContextMenu.Items, "tool.lnk"), MouseButtons.Right)
                  Assert.Equal({app.GetMessage(1), app.GetMessage(2), app.GetMessage(3)}, form.ProgramMenu.Items.Cast(Of ToolStripItem)().Select(Function(i) i.Text))
 
-                 Press(Item(form.TrayContextMenu.Items, "run.sh"), MouseButtons.Right)
+                 ' The Apps key on the selected entry does what a right-click does.
+                 form.TrayContextMenu.Show()
+                 Item(form.TrayContextMenu.Items, "run.sh").Select()
+                 GetType(ToolStripItem).GetMethod("ProcessCmdKey", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Item(form.TrayContextMenu.Items, "run.sh"), {New Message(), Keys.Apps})
                  Assert.Equal({app.GetMessage(1), app.GetMessage(2)}, form.ProgramMenu.Items.Cast(Of ToolStripItem)().Select(Function(i) i.Text))
                  WhenShown(Of ParamInputForm)(Sub(dialog)
                                                   dialog.TextBoxParam.Text = "one two"
