@@ -4,7 +4,7 @@ Imports System.IO
 Public Class AssociatedProgramLocator
   Protected Friend Function GetAssociatedProgramPath(ByVal filePath As String) As String
     Dim sExtension As String = System.IO.Path.GetExtension(filePath)
-    If sExtension.Substring(0, 1) <> "." Then sExtension = "." & sExtension
+    If Not sExtension.StartsWith(".") Then sExtension = "." & sExtension
 
     Dim sOpenWithCmd As String = ""
     Dim sApp As String = ""
@@ -28,8 +28,8 @@ Public Class AssociatedProgramLocator
 
           sBuffer = rk.GetValue("MRUList")
           ' MRUList lists value names by recency, so its first letter names the most recent
-          ' program.
-          sApp = rk.GetValue(sBuffer.Substring(0, 1))
+          ' program. Without it sApp stays empty and the default below is used.
+          If sBuffer <> "" Then sApp = rk.GetValue(sBuffer.Substring(0, 1))
           rk.Close()
         Else
           ' Throwing here sends control to the Catch, which falls back to the system default under
@@ -83,7 +83,8 @@ Public Class AssociatedProgramLocator
 
     If idx = -1 Then
 
-      sOpenWithCmd = System.IO.Path.GetFileName(sOpenWithCmd)
+      ' An unquoted path such as C:\A\b.exe %1 gives C:\A\b.exe.
+      sOpenWithCmd = sOpenWithCmd.Split({" %"}, StringSplitOptions.None)(0)
 
     ElseIf idx = 0 Then
 

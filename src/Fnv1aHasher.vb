@@ -9,8 +9,9 @@ Module Fnv1aHasher
         ' Nothing hashes the same as an empty string.
         If InputSource IsNot Nothing Then
             For i As Integer = 0 To InputSource.Length - 1
-                ' Hashes whole UTF-16 code units, not UTF-8 bytes.
-                FVA = (CUInt(AscW(InputSource(i))) Xor FVA) * 16777619UI
+                ' Hashes whole UTF-16 code units, not UTF-8 bytes. The product is taken in 64 bits
+                ' and cut to 32, since a UInteger multiply that overflows throws.
+                FVA = CUInt(((CUInt(AscW(InputSource(i))) Xor FVA) * 16777619UL) And &HFFFFFFFFUL)
             Next
         End If
         Return FVA

@@ -55,8 +55,8 @@ Public Class MenuConfig
             state.IsMouseDown = False
             state.PressedButtons = MouseButtons.None
             'MainFormLoc情報の初期化
-            Integer.TryParse((Screen.GetWorkingArea(New Point(0, 0)).Width / 2).ToString, centerX)
-            Integer.TryParse((Screen.GetWorkingArea(New Point(0, 0)).Height / 2).ToString, centerY)
+            Integer.TryParse((Screen.GetWorkingArea(New Point(0, 0)).Width \ 2).ToString, centerX)
+            Integer.TryParse((Screen.GetWorkingArea(New Point(0, 0)).Height \ 2).ToString, centerY)
             state.AnchorPoint = New Point(centerX, centerY)
             state.CursorPoint = New Point(centerX, centerY)
             'mainProcess情報の初期化
@@ -368,8 +368,9 @@ Public Class MenuConfig
             End With
 
         Catch ex As Exception
-            ' Any exception in the loop, including the product-name and empty-version checks,
-            ' throws away every value read so far and returns pure defaults.
+            ' Any exception in the loop, including the product-name and empty-version checks, is
+            ' shown, then every value read so far is thrown away and pure defaults are returned.
+            mainForm.Messages.ShowMessage(ex.Message, MessageBoxIcon.Exclamation)
             Call ApplyDefaultSettings(retMyDT)
         End Try
         Return retMyDT

@@ -376,10 +376,10 @@ Partial Public Class SettingsForm
                         End If
 
                         ' Focus and a selected first item allow keyboard navigation; an empty menu
-                        ' makes Items(0) throw, and the Catch below reports it.
+                        ' has no item to select.
                         TrayContextMenu.Focus()
 
-                        TrayContextMenu.Items(0).Select()
+                        If TrayContextMenu.Items.Count > 0 Then TrayContextMenu.Items(0).Select()
 
                         TrayContextMenu.BackColor = SystemColors.Control
                         TrayContextMenu.ForeColor = SystemColors.ControlText

@@ -9,7 +9,7 @@ Partial Public Class SettingsForm
 
         Dim dialog As FolderBrowserDialog = New FolderBrowserDialog()
 
-        ' Any error, including a failure to create a folder, ends the method with no message and
+        ' Any error, including a failure to create a folder, ends the method with a message and
         ' the text box unchanged.
         Try
 
@@ -59,6 +59,7 @@ Partial Public Class SettingsForm
             End If
 
         Catch ex As Exception
+            Messages.ShowMessage(ex.Message, MessageBoxIcon.Warning)
         End Try
 
     End Sub
@@ -90,6 +91,7 @@ Partial Public Class SettingsForm
             End If
 
         Catch ex As Exception
+            Messages.ShowMessage(ex.Message, MessageBoxIcon.Warning)
         End Try
 
     End Sub

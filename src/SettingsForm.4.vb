@@ -363,33 +363,31 @@ Partial Public Class SettingsForm
             psi.Verb = "runas"
 
             '_____拡張子chk_____
-            ItemLength = (tmpresult.Length - tmpresult.LastIndexOf(".exe"))
+            ItemLength = (tmpresult.Length - tmpresult.LastIndexOf(".exe", StringComparison.OrdinalIgnoreCase))
             ' The extension test works as Length minus LastIndexOf. For "C:\a\b.exe" that is 10 -
-            ' 6 = 4, so a result of exactly 4 means the path ends in that extension. The match is
-            ' case-sensitive, so "B.EXE" does not count here.
+            ' 6 = 4, so a result of exactly 4 means the path ends in that extension, in any case.
             If ItemLength = 4 Then ExceptApp = True
-            ItemLength = (tmpresult.Length - tmpresult.LastIndexOf(".com"))
+            ItemLength = (tmpresult.Length - tmpresult.LastIndexOf(".com", StringComparison.OrdinalIgnoreCase))
             If ItemLength = 4 Then ExceptApp = True
-            ItemLength = (tmpresult.Length - tmpresult.LastIndexOf(".msi"))
+            ItemLength = (tmpresult.Length - tmpresult.LastIndexOf(".msi", StringComparison.OrdinalIgnoreCase))
             If ItemLength = 4 Then ExceptApp = True
-            ItemLength = (tmpresult.Length - tmpresult.LastIndexOf(".lnk"))
+            ItemLength = (tmpresult.Length - tmpresult.LastIndexOf(".lnk", StringComparison.OrdinalIgnoreCase))
             If ItemLength = 4 Then ExceptApp = True
-            ItemLength = (tmpresult.Length - tmpresult.LastIndexOf(".scr"))
+            ItemLength = (tmpresult.Length - tmpresult.LastIndexOf(".scr", StringComparison.OrdinalIgnoreCase))
             If ItemLength = 4 Then ExceptApp = True
-            ItemLength = (tmpresult.Length - tmpresult.LastIndexOf(".url"))
+            ItemLength = (tmpresult.Length - tmpresult.LastIndexOf(".url", StringComparison.OrdinalIgnoreCase))
             If ItemLength = 4 Then ExceptApp = True
-            ItemLength = (tmpresult.Length - tmpresult.LastIndexOf(".msc"))
+            ItemLength = (tmpresult.Length - tmpresult.LastIndexOf(".msc", StringComparison.OrdinalIgnoreCase))
             If ItemLength = 4 Then ExceptApp = True
-            ItemLength = (tmpresult.Length - tmpresult.LastIndexOf(".cpl"))
+            ItemLength = (tmpresult.Length - tmpresult.LastIndexOf(".cpl", StringComparison.OrdinalIgnoreCase))
             If ItemLength = 4 Then ExceptApp = True
 
             '_____拡張子以外_____
             If ExceptApp = False Then
                 LastFolder = DisplayOption.GetAssociatedProgramPath(tmpresult)
-                ' Only the file name of the associated program is used here, not its full path.
-                psi.FileName = Path.GetFileName(LastFolder)
+                psi.FileName = LastFolder
                 '_____ファイル・フォルダを引数に指定_____
-                psi.Arguments = tmpresult
+                psi.Arguments = """" & tmpresult & """"
             Else
                 psi.FileName = tmpresult
             End If

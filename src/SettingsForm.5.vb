@@ -78,6 +78,8 @@ Partial Public Class SettingsForm
             sf.LineAlignment = StringAlignment.Center
             e.Graphics.FillRectangle(tabBackBrush, e.Bounds)
             e.Graphics.DrawString(s, e.Font, tabForeBrush, e.Bounds, sf)
+            tabBackBrush.Dispose()
+            sf.Dispose()
 
         Catch ex As Exception
 

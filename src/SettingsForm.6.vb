@@ -100,7 +100,7 @@ Partial Public Class SettingsForm
 					Dim smallIconHandle As IntPtr = IntPtr.Zero
 
 					' Use regular folder icon from imageres.dll
-					If BackupSettings.FontSize >= 0 Then
+					If BackupSettings.FontSize >= 0 And BackupSettings.FontSize < 30 Then
 						iconHandle = NativeMethods.ExtractIcon(Me.Handle, Environment.GetFolderPath(Environment.SpecialFolder.System) & IO.Path.DirectorySeparatorChar & "imageres.dll", 3)
 					ElseIf BackupSettings.FontSize >= 30 Then
 						' Use better quality folder icon if icon size >= 30px
@@ -109,6 +109,8 @@ Partial Public Class SettingsForm
 					End If
 
 					folderItem.Image = Icon.FromHandle(iconHandle).ToBitmap()
+					' ToBitmap made a separate image, so the native icon handle can be freed here.
+					NativeMethods.DestroyIcon(iconHandle)
 					folderItem.Font = New Font(folderItem.Font.Name, BackupSettings.FontSize)
 
 					folderItem.Text = System.IO.Path.GetFileName(folder)
@@ -128,8 +130,6 @@ Partial Public Class SettingsForm
 					' The icon size follows the font, so font size 12 gives 17x17 images.
 					TrayContextMenu.ImageScalingSize = New Size(BackupSettings.FontSize + 5, BackupSettings.FontSize + 5)
 					TrayContextMenu.Items.Add(folderItem)
-					' ToBitmap made a separate image, so the native icon handle can be freed here.
-					NativeMethods.DestroyIcon(iconHandle)
 					Application.DoEvents()
 
 				Catch memoryError As OutOfMemoryException
@@ -140,7 +140,7 @@ Partial Public Class SettingsForm
 					State.IsDragging = False
 
 				Catch itemError As Exception
-
+					Messages.ShowMessage(itemError.Message, MessageBoxIcon.Error)
 				End Try
 			Next
 
@@ -225,6 +225,7 @@ Partial Public Class SettingsForm
 
 					fileIcon = Icon.ExtractAssociatedIcon(entryPath)
 					fileItem.Image = fileIcon.ToBitmap()
+					fileIcon.Dispose()
 
 					If BackupSettings.DarkModeFlag = True Then
 						fileItem.BackColor = _highlightColor
@@ -283,6 +284,8 @@ Partial Public Class SettingsForm
 			If BackupSettings.CacheModeFlag = False Then GC.Collect()
 
 		Catch ex As Exception
+			Messages.ShowMessage(ex.Message, MessageBoxIcon.Error)
+			State.IsLoaded = False
 		End Try
 
 	End Sub

@@ -213,6 +213,9 @@ Partial Public Class SettingsForm
               End If
 
               folderItem.Image = Drawing.Icon.FromHandle(largeIcon).ToBitmap()
+              ' Icon.FromHandle does not take ownership of the handle. ToBitmap has already copied
+              ' the image, so the handle can be destroyed here.
+              NativeMethods.DestroyIcon(largeIcon)
               ' The font size comes straight from the settings. A size of zero or less makes the
               ' Font constructor throw, and the catch below then skips this item.
               folderItem.Font = New Font(folderItem.Font.Name, BackupSettings.FontSize)
@@ -239,10 +242,6 @@ Partial Public Class SettingsForm
               parentItem.ImageScaling = ToolStripItemImageScaling.SizeToFit
               ' メニュー
               parentItem.DropDownItems.Add(folderItem)
-
-              ' Icon.FromHandle does not take ownership of the handle. ToBitmap has already copied
-              ' the image, so the handle can be destroyed here.
-              NativeMethods.DestroyIcon(largeIcon)
 
               System.Windows.Forms.Application.DoEvents()
 
@@ -418,6 +417,7 @@ Partial Public Class SettingsForm
               ' and is left out of the menu.
               fileIcon = System.Drawing.Icon.ExtractAssociatedIcon(itemPath)
               fileItem.Image = fileIcon.ToBitmap()
+              fileIcon.Dispose()
 
               If BackupSettings.DarkModeFlag = True Then
                 fileItem.BackColor = _highlightColor

@@ -63,6 +63,35 @@ Public Class JobTests
     End Sub
 
     <Fact>
+    Public Sub RunAsAdministratorStartsProgramsAndOpensDocumentsWithTheirProgram()
+        OnUi(Sub(root)
+                 Script(Path.Combine(root, "Menu", "TOOL.EXE"), Path.Combine(root, "tool.txt"))
+                 ' The program is not on the search path, and the two spaces survive only as one argument.
+                 Dim opener As String = Script(Path.Combine(root, "bin", "open.sh"), Path.Combine(root, "opened.txt"))
+                 IO.File.WriteAllText(Path.Combine(root, "Menu", "my  doc.apptest"), "")
+                 Try
+                     Microsoft.Win32.Registry.ClassesRoot.CreateSubKey(".apptest").SetValue("", "AppTestFile")
+                     Microsoft.Win32.Registry.ClassesRoot.CreateSubKey("AppTestFile\shell\open\command").SetValue("", opener & " %1")
+                     WriteSettings(root)
+                     Dim form As SettingsForm = LoadForm()
+
+                     For Each entry As String In {"TOOL.EXE", "my  doc.apptest"}
+                         Press(Item(form.TrayContextMenu.Items, entry), MouseButtons.Right)
+                         form.RunAsAdminItem.PerformClick()
+                     Next
+
+                     Assert.Equal("", WaitForText(Path.Combine(root, "tool.txt")))
+                     Assert.Equal(Path.Combine(root, "Menu", "my  doc.apptest"), WaitForText(Path.Combine(root, "opened.txt")))
+                     Assert.Empty(Shown(form))
+                     Assert.Equal("", form.DisplayOption.GetAssociatedProgramPath(Path.Combine(root, "Menu", "noext")))
+                 Finally
+                     Microsoft.Win32.Registry.ClassesRoot.DeleteSubKeyTree(".apptest", False)
+                     Microsoft.Win32.Registry.ClassesRoot.DeleteSubKeyTree("AppTestFile", False)
+                 End Try
+             End Sub)
+    End Sub
+
+    <Fact>
     Public Sub OkSavesTheSettingsAndCancelRestoresThem()
         OnUi(Sub(root)
                  WriteSettings(root)

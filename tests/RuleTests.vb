@@ -105,6 +105,24 @@ Public Class RuleTests
     End Sub
 
     <Fact>
+    Public Sub SpaceOnTheLauncherTogglesAnEmptyMenu()
+        OnUi(Sub(root)
+                 WriteSettings(root)
+                 Dim form As SettingsForm = LoadForm()
+                 For Each open As Boolean In {True, False, True}
+                     Raise(form, "RunButtonKeyPress", New KeyPressEventArgs(" "c))
+                     Assert.Equal(open, form.State.IsPressed)
+                 Next
+                 Assert.Empty(Shown(form))
+             End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub HashWrapsAt32Bits()
+        Assert.Equal(&HBF9CF968UI, ComputeHash("foobar"))
+    End Sub
+
+    <Fact>
     Public Sub MenuLevelAndHiddenNamesLimitTheMenu()
         OnUi(Sub(root)
                  Directory.CreateDirectory(Path.Combine(root, "Menu", "Top", "Inner"))

@@ -2,7 +2,8 @@
 
 ''' <summary>
 ''' Runs each test on one STA thread, where the forms live, in a temp folder that stands in for
-''' the user's config folder (XDG_CONFIG_HOME) and holds the menu folder.
+''' the user's config folder (XDG_CONFIG_HOME) and holds the menu folder; Mono's machine registry,
+''' where the file types live, is a temp folder too (MONO_REGISTRY_PATH).
 ''' </summary>
 Friend Module TestSupport
     Private ReadOnly Work As New Concurrent.BlockingCollection(Of Action)
@@ -29,6 +30,7 @@ Friend Module TestSupport
                              Dim root As String = Path.Combine(Path.GetTempPath(), "AppTests", Guid.NewGuid().ToString("N"))
                              Directory.CreateDirectory(Path.Combine(root, "Menu"))
                              Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Path.Combine(root, "config"))
+                             Environment.SetEnvironmentVariable("MONO_REGISTRY_PATH", Path.Combine(Path.GetTempPath(), "AppTests", "registry"))
                              body(root)
                          Catch ex As Exception
                              failure = ex
