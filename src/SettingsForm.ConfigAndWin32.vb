@@ -165,7 +165,7 @@ Partial Public Class SettingsForm
                 _mainWindow.Show() 'フォームの表示
             ElseIf r.ShowMode = 1 Then
                 _mainWindow.Hide()
-                Me.NotifyIconTray.Icon = Resources2.Normal
+                Me.NotifyIconTray.Icon = My.Resources.Normal
                 Me.NotifyIconTray.Visible = True
             Else
                 Me.NotifyIconTray.Visible = False

@@ -137,7 +137,7 @@ Partial Public Class SettingsForm
         Me.LabelSerialID.AutoSize = True
         Me.LabelSerialID.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
         Me.LabelSerialID.ForeColor = System.Drawing.Color.White
-        Me.LabelSerialID.Image = Global.App.Resources2.SerialTag
+        Me.LabelSerialID.Image = Global.App.My.Resources.Resources.SerialTag
         Me.LabelSerialID.Location = New System.Drawing.Point(16, 528)
         Me.LabelSerialID.MinimumSize = New System.Drawing.Size(104, 16)
         Me.LabelSerialID.Name = "LabelSerialID"

@@ -28,7 +28,7 @@ Partial Public Class SettingsForm
             Text = Application.ProductName + " Ver" + Application.ProductVersion
 
             ShowHelp()
-            Icon = Resources2.Wait
+            Icon = My.Resources.Wait
 
             '初期値の設定
             LabelFontSize.Location = New Point(LabelFontSizeX, LabelFontSizeY)
@@ -46,11 +46,11 @@ Partial Public Class SettingsForm
 
             _mainWindow = New MenuButtonForm()
 
-            _mainWindow.Icon = Resources2.Normal
+            _mainWindow.Icon = My.Resources.Normal
 
-            _mainWindow.ButtonRun.BackgroundImage = Resources2.Normal.ToBitmap()
+            _mainWindow.ButtonRun.BackgroundImage = My.Resources.Normal.ToBitmap()
 
-            NotifyIconTray.Icon = Resources2.Normal
+            NotifyIconTray.Icon = My.Resources.Normal
 
             _mainWindow.ApplyScale(State.Scale)
 
@@ -77,7 +77,7 @@ Partial Public Class SettingsForm
             'Wait
             ActionMenuItems = New ParamInputForm
 
-            ActionMenuItems.Icon = Resources2.Wait
+            ActionMenuItems.Icon = My.Resources.Wait
 
             ActionMenuItems.Visible = False
 
@@ -147,9 +147,9 @@ Partial Public Class SettingsForm
 
             App.InvokeRefresh()
 
-            _mainWindow.ButtonRun.BackgroundImage = Resources2.Run.ToBitmap()
+            _mainWindow.ButtonRun.BackgroundImage = My.Resources.Run.ToBitmap()
 
-            NotifyIconTray.Icon = Resources2.Run
+            NotifyIconTray.Icon = My.Resources.Run
 
             '**************************************
             State.IsHovering = False
@@ -166,9 +166,9 @@ Partial Public Class SettingsForm
 
             TrayContextMenu.Close()
 
-            _mainWindow.ButtonRun.BackgroundImage = Resources2.Normal.ToBitmap()
+            _mainWindow.ButtonRun.BackgroundImage = My.Resources.Normal.ToBitmap()
 
-            NotifyIconTray.Icon = Resources2.Normal
+            NotifyIconTray.Icon = My.Resources.Normal
 
         Catch ex As Exception
             ' Any failure during load is reported and then handled as a closed form.
@@ -259,7 +259,7 @@ Partial Public Class SettingsForm
                     ' A press while the menu is still being built only raises IsHovering and
                     ' closes the menu; it never starts a second build.
                     If State.IsDragging Then
-                        _mainWindow.ButtonRun.BackgroundImage = Resources2.Normal.ToBitmap()
+                        _mainWindow.ButtonRun.BackgroundImage = My.Resources.Normal.ToBitmap()
 
                         State.IsHovering = True
 
@@ -269,7 +269,7 @@ Partial Public Class SettingsForm
                         ' IsPressed makes the button a toggle: the first click builds and shows the
                         ' menu, the next one closes it.
                         If Not State.IsPressed Then
-                            _mainWindow.ButtonRun.BackgroundImage = Resources2.Run.ToBitmap()
+                            _mainWindow.ButtonRun.BackgroundImage = My.Resources.Run.ToBitmap()
 
                             State.IsHovering = False
 
@@ -298,7 +298,7 @@ Partial Public Class SettingsForm
 
                             State.IsDragging = False
 
-                            _mainWindow.ButtonRun.BackgroundImage = Resources2.Wait.ToBitmap()
+                            _mainWindow.ButtonRun.BackgroundImage = My.Resources.Wait.ToBitmap()
 
                         Else  '実行中にもう一度クリックされた
 
@@ -306,7 +306,7 @@ Partial Public Class SettingsForm
 
                             State.IsPressed = False
 
-                            _mainWindow.ButtonRun.BackgroundImage = Resources2.Normal.ToBitmap()
+                            _mainWindow.ButtonRun.BackgroundImage = My.Resources.Normal.ToBitmap()
 
                         End If
                     End If
@@ -345,7 +345,7 @@ Partial Public Class SettingsForm
                 FormShowPosition()
                 State.AnchorPoint = _mainWindow.Location
                 If State.IsDragging Then
-                    _mainWindow.ButtonRun.BackgroundImage = Resources2.Normal.ToBitmap()
+                    _mainWindow.ButtonRun.BackgroundImage = My.Resources.Normal.ToBitmap()
 
                     State.IsHovering = True
 
@@ -353,7 +353,7 @@ Partial Public Class SettingsForm
 
                 Else
                     If Not State.IsPressed Then
-                        _mainWindow.ButtonRun.BackgroundImage = Resources2.Run.ToBitmap()
+                        _mainWindow.ButtonRun.BackgroundImage = My.Resources.Run.ToBitmap()
 
                         State.IsHovering = False
 
@@ -386,7 +386,7 @@ Partial Public Class SettingsForm
 
                         State.IsDragging = False
 
-                        _mainWindow.ButtonRun.BackgroundImage = Resources2.Wait.ToBitmap()
+                        _mainWindow.ButtonRun.BackgroundImage = My.Resources.Wait.ToBitmap()
 
                     Else  '実行中にもう一度クリックされた
 
@@ -394,7 +394,7 @@ Partial Public Class SettingsForm
 
                         State.IsPressed = False
 
-                        _mainWindow.ButtonRun.BackgroundImage = Resources2.Normal.ToBitmap()
+                        _mainWindow.ButtonRun.BackgroundImage = My.Resources.Normal.ToBitmap()
 
                     End If
                 End If

@@ -67,9 +67,9 @@ Partial Public Class SettingsForm
 
             '_____ボタンをnoramlに表示_____ボタンをnoramlに表示_________________
             If BackupSettings.ShowMode = 1 Then
-                NotifyIconTray.Icon = Resources2.Normal
+                NotifyIconTray.Icon = My.Resources.Normal
             Else
-                _mainWindow.ButtonRun.BackgroundImage = Resources2.Normal.ToBitmap()
+                _mainWindow.ButtonRun.BackgroundImage = My.Resources.Normal.ToBitmap()
             End If
 
             MouseBtnStatus()
@@ -468,9 +468,9 @@ Partial Public Class SettingsForm
                 If State.IsDragging = True Then
                     ''_____ボタンをnoramlに戻す_____ボタンをnoramlに戻す______________
                     If BackupSettings.ShowMode = 1 Then
-                        NotifyIconTray.Icon = Resources2.Normal
+                        NotifyIconTray.Icon = My.Resources.Normal
                     Else
-                        _mainWindow.ButtonRun.BackgroundImage = Resources2.Normal.ToBitmap()
+                        _mainWindow.ButtonRun.BackgroundImage = My.Resources.Normal.ToBitmap()
                     End If
                     State.IsHovering = True
                     ' 閉じる
@@ -481,9 +481,9 @@ Partial Public Class SettingsForm
                     If State.IsPressed = False Then
                         ''_____ボタンをwaitに戻す_____ボタンをwaitに戻す______________
                         If BackupSettings.ShowMode = 1 Then
-                            NotifyIconTray.Icon = Resources2.Run
+                            NotifyIconTray.Icon = My.Resources.Run
                         Else
-                            _mainWindow.ButtonRun.BackgroundImage = Resources2.Run.ToBitmap()
+                            _mainWindow.ButtonRun.BackgroundImage = My.Resources.Run.ToBitmap()
                         End If
                         State.IsHovering = False
 
@@ -517,9 +517,9 @@ Partial Public Class SettingsForm
 
                         State.IsDragging = False
                         If BackupSettings.ShowMode = 1 Then
-                            NotifyIconTray.Icon = Resources2.Wait
+                            NotifyIconTray.Icon = My.Resources.Wait
                         Else
-                            _mainWindow.ButtonRun.BackgroundImage = Resources2.Wait.ToBitmap()
+                            _mainWindow.ButtonRun.BackgroundImage = My.Resources.Wait.ToBitmap()
                         End If
                     Else
                         ' 閉じる
@@ -527,9 +527,9 @@ Partial Public Class SettingsForm
                         State.IsPressed = False
                         ''_____ボタンののアイコンを元に戻す_____
                         If BackupSettings.ShowMode = 1 Then
-                            NotifyIconTray.Icon = Resources2.Normal
+                            NotifyIconTray.Icon = My.Resources.Normal
                         Else
-                            _mainWindow.ButtonRun.BackgroundImage = Resources2.Normal.ToBitmap()
+                            _mainWindow.ButtonRun.BackgroundImage = My.Resources.Normal.ToBitmap()
                         End If
                     End If
                 End If

@@ -543,14 +543,14 @@ Partial Public Class SettingsForm
             If State.IsPressed Then
                 TrayContextMenu.Close()
                 State.IsPressed = False
-                _mainWindow.ButtonRun.BackgroundImage = Resources2.Normal.ToBitmap()
-                NotifyIconTray.Icon = Resources2.Normal
+                _mainWindow.ButtonRun.BackgroundImage = My.Resources.Normal.ToBitmap()
+                NotifyIconTray.Icon = My.Resources.Normal
 
             End If
 
             'process/デスクトップのアイコンを変更
-            _mainWindow.ButtonRun.BackgroundImage = Resources2.Run.ToBitmap()
-            NotifyIconTray.Icon = Resources2.Run
+            _mainWindow.ButtonRun.BackgroundImage = My.Resources.Run.ToBitmap()
+            NotifyIconTray.Icon = My.Resources.Run
 
             State.IsHovering = False
             ' These flags stay set only while ResetMenu rebuilds the menu. The Run icon is shown
@@ -563,8 +563,8 @@ Partial Public Class SettingsForm
             State.IsPressed = False
             State.IsDragging = False
             'process/デスクトップのアイコンを変更
-            _mainWindow.ButtonRun.BackgroundImage = Resources2.Normal.ToBitmap()
-            NotifyIconTray.Icon = Resources2.Normal
+            _mainWindow.ButtonRun.BackgroundImage = My.Resources.Normal.ToBitmap()
+            NotifyIconTray.Icon = My.Resources.Normal
 
         Catch ex As Exception
             Messages.ShowMessage(ex.Message, MessageBoxIcon.Error)

@@ -121,12 +121,12 @@ Partial Public Class SettingsForm
             If e.Button = MouseButtons.Left Then
                 'マウス左クリック
                 If State.IsDragging Then
-                    NotifyIconTray.Icon = Resources2.Normal
+                    NotifyIconTray.Icon = My.Resources.Normal
                     State.IsHovering = True
                     TrayContextMenu.Close()
                 ElseIf Not State.IsPressed Then
 
-                    NotifyIconTray.Icon = Resources2.Run
+                    NotifyIconTray.Icon = My.Resources.Run
                     State.IsHovering = False
                     State.IsPressed = True
                     State.IsDragging = True
@@ -154,13 +154,13 @@ Partial Public Class SettingsForm
                     ' stays set, so the next left click takes the close branch.
                     State.IsDragging = False
 
-                    NotifyIconTray.Icon = Resources2.Wait
+                    NotifyIconTray.Icon = My.Resources.Wait
 
                 Else
                     TrayContextMenu.Close()
                     State.IsPressed = False
 
-                    NotifyIconTray.Icon = Resources2.Normal
+                    NotifyIconTray.Icon = My.Resources.Normal
 
                 End If
 
