@@ -3,7 +3,7 @@
 ''' </summary>
 Friend Class AppHelper
     Private ReadOnly _form As SettingsForm
-    Friend ShortcutKeys As New NativeMethods
+    Friend Native As New NativeMethods
 
     Friend Sub New(form As SettingsForm)
         ' The form's handle owns the hot key.
@@ -92,7 +92,7 @@ Friend Class AppHelper
         End Try
     End Function
 
-    ''' <summary> Writes the start-up shortcut that ApplyStartupSettings deletes when the box is cleared. </summary>
+    ''' <summary> Writes the start-up shortcut that ApplySettings deletes when the box is cleared. </summary>
     Friend Function RegisterStartup(arguments As String) As Boolean
         Try
             Dim shortcut As IWshRuntimeLibrary.IWshShortcut = New IWshRuntimeLibrary.WshShell().CreateShortcut(Environment.GetFolderPath(Environment.SpecialFolder.Startup) & IO.Path.DirectorySeparatorChar & Application.ProductName & ".lnk")

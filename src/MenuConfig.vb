@@ -42,14 +42,14 @@ Public Class MenuConfig
             'スタートアップ情報の初期化
             state.IsActive = False
             'SerialID情報の初期化
-            state.Level = 1
+            state.HotKeyId = 1
             state.InputBuffer = ""
             'SerialPS情報の初期化
             state.Buffer = New Byte(rnd.Next(0, 5)) {}
             state.Scale = 1.0F
             'ShortCutKey情報の初期化
-            state.IsDragging = False
-            state.IsHovering = False
+            state.IsBuildingMenu = False
+            state.IsBuildCancelled = False
             state.IsPressed = False
             'マウスアクション
             state.IsMouseDown = False
@@ -149,7 +149,7 @@ Public Class MenuConfig
         Dim retKeyPair As New Dictionary(Of String, String)
         Dim ErrCount As Integer = 0
         Try
-            With mainForm.Messages.ShortcutKeys
+            With mainForm.Messages.Native
                 retKeyPair.Add("ST,Software", Application.ProductName)
                 retKeyPair.Add("ST,Version", Application.ProductVersion)
 
@@ -198,7 +198,7 @@ Public Class MenuConfig
             Call ApplyDefaultSettings(retMyDT)
             Dim inMajV As Integer
             Dim inMiV As Integer
-            With mainForm.Messages.ShortcutKeys
+            With mainForm.Messages.Native
                 For Each rec As String In settingsMap.Keys
                     ' Keys without a comma, such as the check code entry, are skipped. The part
                     ' before the comma is a type tag that is not used here; dispatch goes by the
@@ -609,7 +609,7 @@ Public Class MenuConfig
         mainForm.State.IsMouseDown = False
         mainForm.State.PressedButtons = MouseButtons.None
         'メニューのコンテキストメニューをクリア
-        mainForm.ActionMenuItems.Size = New Size(CInt(Screen.FromPoint(Control.MousePosition).Bounds.Width / 3), CInt(Screen.FromPoint(Control.MousePosition).Bounds.Height / 5))
+        mainForm.ParamForm.Size = New Size(CInt(Screen.FromPoint(Control.MousePosition).Bounds.Width / 3), CInt(Screen.FromPoint(Control.MousePosition).Bounds.Height / 5))
         ' ResetHandler is invoked only after the tray menu has been emptied.
         mainForm.TrayContextMenu.Items.Clear()
         ResetHandler.Invoke()
@@ -629,12 +629,12 @@ Public Class MenuConfig
         Public ItemId As Integer
         Public Title As String
         Public TextBuffer As StringBuilder
-        Public EventFlags As UInteger
-        Public MessageCode As UInteger
+        Public DpiX As UInteger
+        Public DpiY As UInteger
         Public WParam As UInteger
         Public LParam As UInteger
         Public CursorPoint As Point
-        Public ParentHandle As IntPtr
+        Public MonitorHandle As IntPtr
         Public Flags As NativeMethods.DpiContext
     End Structure
 
@@ -668,19 +668,19 @@ Public Class MenuConfig
     ''' </summary>
     Friend Structure RuntimeState
         Public IsActive As Boolean
-        Public Level As Short
+        Public HotKeyId As Short
         Public InputBuffer As String
         Public Buffer As Byte()
         Public Scale As Single
-        Public IsDragging As Boolean
-        Public IsHovering As Boolean
+        Public IsBuildingMenu As Boolean
+        Public IsBuildCancelled As Boolean
         Public IsPressed As Boolean
         Public IsMouseDown As Boolean
         Public PressedButtons As MouseButtons
         Public AnchorPoint As Point
         Public CursorPoint As Point
         Public LastButtons As MouseButtons
-        Public DragOrigin As Point
+        Public DragTolerance As Point
         Public ViewMode As Integer
         Public IsLoaded As Boolean
         Public HiddenNames As String()

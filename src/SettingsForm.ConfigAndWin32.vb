@@ -10,25 +10,25 @@ Partial Public Class SettingsForm
     ''設定反映および設定ファイル書込み処理
     ''</summary>
     ''<param name="r">設定内容</param>
-    ''<param name="LoadConfigFlg">設定ファイルへの書込みを行う場合True</param>
+    ''<param name="saveToFile">設定ファイルへの書込みを行う場合True</param>
     ''------------------------------------------------------------
     ''<history>
     ''2023/09/23 新規作成
     ''2025/07/09 会話調
     ''------------------------------------------------------------
-    Private Function ApplyStartupSettings(ByRef r As MenuConfig.AppSettings, ByVal LoadConfigFlg As Boolean) As Boolean
+    Private Function ApplySettings(ByRef r As MenuConfig.AppSettings, ByVal saveToFile As Boolean) As Boolean
 
         Dim IniList As New Dictionary(Of String, String)
 
         ' Any exception below is swallowed, and the function then returns False. True is returned
         ' only after every step has run.
-        ApplyStartupSettings = False
+        ApplySettings = False
 
         Try
             Dim I As Integer
             Dim Paths() As String
 
-            If Not _darkModeEnabled Then
+            If Not _isLoading Then
                 If r.StartUpFlag Then
                     '//スタートアッププログラムに登録
                     If Not Messages.RegisterStartup("") Then
@@ -53,9 +53,9 @@ Partial Public Class SettingsForm
             '//ショートカットの登録
             If r.ShortCutKeyFlag And Not String.IsNullOrEmpty(r.ShortCutKey) Then
 
-                ' The level is set before the call because it is passed into RegisterShortcut.
-                State.Level = 1  '処理実行中フラグ
-                If Not Messages.RegisterShortcut(State.Level, r.ShortCutKey) Then
+                ' The id is set before the call because it is passed into RegisterShortcut.
+                State.HotKeyId = 1
+                If Not Messages.RegisterShortcut(State.HotKeyId, r.ShortCutKey) Then
                     Messages.ShowMessage(App.GetMessage(203), MessageBoxIcon.Error)
                 End If
 
@@ -65,12 +65,12 @@ Partial Public Class SettingsForm
             Dim X As Integer = 0
             Dim Y As Integer = 0
             '## 設定座標読込み
-            If LoadConfigFlg Then
-                ' With LoadConfigFlg True, the window keeps its current position, and that
+            If saveToFile Then
+                ' With saveToFile True, the window keeps its current position, and that
                 ' position is copied back into r below.
                 X = _mainWindow.Location.X
                 Y = _mainWindow.Location.Y
-            ElseIf Not LoadConfigFlg Then
+            ElseIf Not saveToFile Then
                 '########## Configを優先した座標計算を実施 ###########
                 X = r.IconPointX
                 Y = r.IconPointY
@@ -129,13 +129,13 @@ Partial Public Class SettingsForm
 
                 '//ダーク配色
                 '//表示色
-                Me.BackColor = _highlightColor
+                Me.BackColor = _darkBackColor
                 Me.ForeColor = System.Drawing.SystemColors.HighlightText
-                Me.TabPageAction.BackColor = _highlightColor
+                Me.TabPageAction.BackColor = _darkBackColor
                 Me.TabPageAction.ForeColor = System.Drawing.SystemColors.HighlightText
-                Me.TabPageExpansion.BackColor = _highlightColor
+                Me.TabPageExpansion.BackColor = _darkBackColor
                 Me.TabPageExpansion.ForeColor = System.Drawing.SystemColors.HighlightText
-                Me.PanelTabTitleArea.BackColor = _highlightColor
+                Me.PanelTabTitleArea.BackColor = _darkBackColor
                 Me.ButtonRegist.BackColor = System.Drawing.SystemColors.ControlDarkDark
                 Me.ButtonExit.BackColor = System.Drawing.SystemColors.ControlDarkDark
                 Me.ButtonStartPath.BackColor = System.Drawing.SystemColors.ControlDarkDark
@@ -143,14 +143,14 @@ Partial Public Class SettingsForm
                 Me.ButtonOK.BackColor = System.Drawing.SystemColors.ControlDarkDark
                 Me.ButtonCancel.BackColor = System.Drawing.SystemColors.ControlDarkDark
 
-                Me._optionsForm.BackColor = _highlightColor
+                Me._optionsForm.BackColor = _darkBackColor
                 Me._optionsForm.ForeColor = System.Drawing.SystemColors.HighlightText
                 Me._optionsForm.ButtonOK.BackColor = System.Drawing.SystemColors.ControlDarkDark
                 Me._optionsForm.ButtonCancel.BackColor = System.Drawing.SystemColors.ControlDarkDark
 
-                Me._mainWindow.BackColor = _highlightColor
+                Me._mainWindow.BackColor = _darkBackColor
 
-                Me.TrayContextMenu.BackColor = _highlightColor
+                Me.TrayContextMenu.BackColor = _darkBackColor
                 Me.TrayContextMenu.ForeColor = System.Drawing.SystemColors.HighlightText
 
                 Me.TrayContextMenu.ShowImageMargin = True
@@ -184,7 +184,7 @@ Partial Public Class SettingsForm
             End If
 
             '//設定ファイルへの書込み
-            If LoadConfigFlg Then
+            If saveToFile Then
                 '//セクション設定
                 IniList = App.BuildSettingsMap(r)
                 ' A failed write is reported but does not change the True result.
@@ -242,7 +242,7 @@ Partial Public Class SettingsForm
 
         ' Each call grows Monitors by one slot and stores the handle at the end. After an
         ' exception the array restarts with this handle alone, and earlier handles are dropped.
-        With Messages.ShortcutKeys
+        With Messages.Native
             Try
                 If IsNothing(.Monitors) Then
                     I = 0
@@ -292,27 +292,27 @@ Partial Public Class SettingsForm
             Info.Title = ""
             ' The buffer gets BufferCapacity characters of room.
             Info.TextBuffer = New StringBuilder(BufferCapacity)
-            Info.EventFlags = 0UI
-            Info.MessageCode = 0UI
+            Info.DpiX = 0UI
+            Info.DpiY = 0UI
             Info.WParam = 0UI
             Info.LParam = 0UI
             Info.CursorPoint = Nothing
-            Info.ParentHandle = Nothing
+            Info.MonitorHandle = Nothing
             Info.Flags = Nothing
 
             State.Scale = 1.0F
 
             ' Flag 2 is MONITOR_DEFAULTTONEAREST, so a monitor is returned even when the window is
             ' not on any of them.
-            Info.ParentHandle = NativeMethods.MonitorFromWindow(Info.WindowHandle, 2L)
-            If Not IsNothing(Info.ParentHandle) Then
-                ' Type 0 asks for the effective DPI. The X and Y results come back in EventFlags
-                ' and MessageCode, and only a zero (S_OK) result is trusted.
-                If NativeMethods.GetDpiForMonitor(Info.ParentHandle, 0, Info.EventFlags, Info.MessageCode) = 0 Then
-                    If Info.MessageCode > 0 Then
+            Info.MonitorHandle = NativeMethods.MonitorFromWindow(Info.WindowHandle, 2L)
+            If Not IsNothing(Info.MonitorHandle) Then
+                ' Type 0 asks for the effective DPI. The X and Y results come back in DpiX
+                ' and DpiY, and only a zero (S_OK) result is trusted.
+                If NativeMethods.GetDpiForMonitor(Info.MonitorHandle, 0, Info.DpiX, Info.DpiY) = 0 Then
+                    If Info.DpiY > 0 Then
                         ' The scale is the vertical DPI over the 96 baseline. For example, 144
                         ' gives 1.5. A failed call or a zero DPI leaves the scale at 1.0.
-                        State.Scale = CSng(Info.MessageCode / 96)
+                        State.Scale = CSng(Info.DpiY / 96)
                     End If
                 End If
             End If

@@ -22,7 +22,7 @@ Partial Public Class SettingsForm
         Me.RadioButtonModeTasktray = New System.Windows.Forms.RadioButton()
         Me.RadioButtonModeIcon = New System.Windows.Forms.RadioButton()
         Me.CheckBoxMultiProc = New System.Windows.Forms.CheckBox()
-        Me.Label1 = New System.Windows.Forms.Label()
+        Me.LabelOperationOption = New System.Windows.Forms.Label()
         Me.TextBoxMenuLevel = New System.Windows.Forms.TextBox()
         Me.TextBoxHiddenFile = New System.Windows.Forms.TextBox()
         Me.LabelMenuLevel = New System.Windows.Forms.Label()
@@ -160,7 +160,7 @@ Partial Public Class SettingsForm
         Me.TabPageExpansion.Controls.Add(Me.CheckBoxCacheMode)
         Me.TabPageExpansion.Controls.Add(Me.GroupBoxDisplayMode)
         Me.TabPageExpansion.Controls.Add(Me.CheckBoxMultiProc)
-        Me.TabPageExpansion.Controls.Add(Me.Label1)
+        Me.TabPageExpansion.Controls.Add(Me.LabelOperationOption)
         Me.TabPageExpansion.Controls.Add(Me.TextBoxMenuLevel)
         Me.TabPageExpansion.Controls.Add(Me.TextBoxHiddenFile)
         Me.TabPageExpansion.Controls.Add(Me.LabelMenuLevel)
@@ -239,15 +239,15 @@ Partial Public Class SettingsForm
         Me.CheckBoxMultiProc.UseVisualStyleBackColor = True
         Me.CheckBoxMultiProc.Visible = False
         '
-        'Label1
+        'LabelOperationOption
         '
-        Me.Label1.AutoSize = True
-        Me.Label1.Font = New System.Drawing.Font("ＭＳ ゴシック", 12.0!, System.Drawing.FontStyle.Underline, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
-        Me.Label1.Location = New System.Drawing.Point(9, 13)
-        Me.Label1.Name = "Label1"
-        Me.Label1.Size = New System.Drawing.Size(119, 16)
-        Me.Label1.TabIndex = 47
-        Me.Label1.Text = "動作オプション"
+        Me.LabelOperationOption.AutoSize = True
+        Me.LabelOperationOption.Font = New System.Drawing.Font("ＭＳ ゴシック", 12.0!, System.Drawing.FontStyle.Underline, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
+        Me.LabelOperationOption.Location = New System.Drawing.Point(9, 13)
+        Me.LabelOperationOption.Name = "LabelOperationOption"
+        Me.LabelOperationOption.Size = New System.Drawing.Size(119, 16)
+        Me.LabelOperationOption.TabIndex = 47
+        Me.LabelOperationOption.Text = "動作オプション"
         '
         'TextBoxMenuLevel
         '
@@ -626,7 +626,7 @@ Partial Public Class SettingsForm
     Friend WithEvents GroupBoxDisplayMode As GroupBox
     Friend WithEvents RadioButtonModeTasktray As RadioButton
     Friend WithEvents RadioButtonModeIcon As RadioButton
-    Friend WithEvents Label1 As Label
+    Friend WithEvents LabelOperationOption As Label
     Friend WithEvents TextBoxMenuLevel As TextBox
     Friend WithEvents TextBoxHiddenFile As TextBox
     Friend WithEvents LabelMenuLevel As Label

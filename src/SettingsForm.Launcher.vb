@@ -10,7 +10,7 @@ Partial Public Class SettingsForm
             Messages = New AppHelper(Me)
             App = New MenuConfig(Me)
 
-            DisplayOption = New AssociatedProgramLocator
+            ProgramLocator = New AssociatedProgramLocator
 
             App.ApplyDefaultSettings(BackupSettings)
 
@@ -21,9 +21,9 @@ Partial Public Class SettingsForm
             App.ShowHandler = New CallbackHandler(AddressOf cmEncodeItem)
             App.RefreshHandler = New NotifyHandler(AddressOf cmValidateSerialNum)
 
-            _darkModeEnabled = True
+            _isLoading = True
 
-            _highlightColor = Color.FromArgb(49, 38, 59)
+            _darkBackColor = Color.FromArgb(49, 38, 59)
 
             Text = Application.ProductName + " Ver" + Application.ProductVersion
 
@@ -75,11 +75,11 @@ Partial Public Class SettingsForm
             _optionsForm.Visible = False
 
             'Wait
-            ActionMenuItems = New ParamInputForm
+            ParamForm = New ParamInputForm
 
-            ActionMenuItems.Icon = My.Resources.Wait
+            ParamForm.Icon = My.Resources.Wait
 
-            ActionMenuItems.Visible = False
+            ParamForm.Visible = False
 
             TrayContextMenu.AutoSize = True
 
@@ -116,7 +116,7 @@ Partial Public Class SettingsForm
                 End If
             End If
 
-            ApplyStartupSettings(BackupSettings, False)
+            ApplySettings(BackupSettings, False)
 
             CheckBoxStartup.TabIndex = 1
             CheckBoxShortCutKeyFlg.TabIndex = 2
@@ -152,15 +152,15 @@ Partial Public Class SettingsForm
             NotifyIconTray.Icon = My.Resources.Run
 
             '**************************************
-            State.IsHovering = False
+            State.IsBuildCancelled = False
 
             State.IsPressed = True
 
-            State.IsDragging = True
+            State.IsBuildingMenu = True
 
             App.ResetMenu()
 
-            State.IsDragging = False
+            State.IsBuildingMenu = False
 
             State.IsPressed = False
 
@@ -173,11 +173,11 @@ Partial Public Class SettingsForm
         Catch ex As Exception
             ' Any failure during load is reported and then handled as a closed form.
             Messages.ShowMessage(ex.Message, MessageBoxIcon.Hand)
-            HandleFormClosed(sender, e)
+            ExitProgram(sender, e)
         Finally
             ' The flag stays on only for the length of the load and is cleared whether the load
             ' succeeds or fails.
-            _darkModeEnabled = False
+            _isLoading = False
         End Try
 
     End Sub
@@ -193,7 +193,7 @@ Partial Public Class SettingsForm
                 State.AnchorPoint.X = _mainWindow.Location.X
                 State.AnchorPoint.Y = _mainWindow.Location.Y
             ElseIf Control.MouseButtons = MouseButtons.Right Then
-                Messages.ReleaseHotKey(State.Level)
+                Messages.ReleaseHotKey(State.HotKeyId)
 
                 ShowSettings(BackupSettings)
 
@@ -239,29 +239,29 @@ Partial Public Class SettingsForm
             If sc.Bounds.Height < sc.Bounds.Width Then
                 ' The tolerance is 1.5% of the screen's shorter side, e.g. 1920x1080 gives
                 ' CInt(16.2) = 16 pixels each way.
-                State.DragOrigin.X = CInt(sc.Bounds.Height * 0.015)
-                State.DragOrigin.Y = CInt(sc.Bounds.Height * 0.015)
+                State.DragTolerance.X = CInt(sc.Bounds.Height * 0.015)
+                State.DragTolerance.Y = CInt(sc.Bounds.Height * 0.015)
             Else
-                State.DragOrigin.X = CInt(sc.Bounds.Width * 0.015)
-                State.DragOrigin.Y = CInt(sc.Bounds.Width * 0.015)
+                State.DragTolerance.X = CInt(sc.Bounds.Width * 0.015)
+                State.DragTolerance.Y = CInt(sc.Bounds.Width * 0.015)
             End If
 
             ' Within the tolerance the press counts as a click, not a drag, so the window snaps
             ' back to where it started and the menu logic runs; beyond it the move is kept as a
             ' drag.
-            If Math.Abs(_mainWindow.Location.X - State.AnchorPoint.X) <= State.DragOrigin.X And _
-                Math.Abs(_mainWindow.Location.Y - State.AnchorPoint.Y) <= State.DragOrigin.Y Then
+            If Math.Abs(_mainWindow.Location.X - State.AnchorPoint.X) <= State.DragTolerance.X And _
+                Math.Abs(_mainWindow.Location.Y - State.AnchorPoint.Y) <= State.DragTolerance.Y Then
 
                 _mainWindow.Location = New Point(State.AnchorPoint.X, State.AnchorPoint.Y)
 
                 If State.LastButtons = MouseButtons.Left Then
 
-                    ' A press while the menu is still being built only raises IsHovering and
+                    ' A press while the menu is still being built only raises IsBuildCancelled and
                     ' closes the menu; it never starts a second build.
-                    If State.IsDragging Then
+                    If State.IsBuildingMenu Then
                         _mainWindow.ButtonRun.BackgroundImage = My.Resources.Normal.ToBitmap()
 
-                        State.IsHovering = True
+                        State.IsBuildCancelled = True
 
                         TrayContextMenu.Close()
 
@@ -271,11 +271,11 @@ Partial Public Class SettingsForm
                         If Not State.IsPressed Then
                             _mainWindow.ButtonRun.BackgroundImage = My.Resources.Run.ToBitmap()
 
-                            State.IsHovering = False
+                            State.IsBuildCancelled = False
 
                             State.IsPressed = True
 
-                            State.IsDragging = True
+                            State.IsBuildingMenu = True
 
                             If BackupSettings.CacheModeFlag And Not State.IsLoaded Then
 
@@ -286,7 +286,7 @@ Partial Public Class SettingsForm
                                 ' The input window gets a third of the width and a fifth of the
                                 ' height of the screen under the cursor, e.g. 1920x1080 gives
                                 ' 640x216.
-                                ActionMenuItems.Size = New Size(CInt(Screen.FromPoint(Control.MousePosition).Bounds.Width / 3), CInt(Screen.FromPoint(Control.MousePosition).Bounds.Height / 5))
+                                ParamForm.Size = New Size(CInt(Screen.FromPoint(Control.MousePosition).Bounds.Width / 3), CInt(Screen.FromPoint(Control.MousePosition).Bounds.Height / 5))
 
                                 TrayContextMenu.Show(Control.MousePosition)
 
@@ -296,7 +296,7 @@ Partial Public Class SettingsForm
                             TrayContextMenu.BackColor = SystemColors.Control
                             TrayContextMenu.ForeColor = SystemColors.ControlText
 
-                            State.IsDragging = False
+                            State.IsBuildingMenu = False
 
                             _mainWindow.ButtonRun.BackgroundImage = My.Resources.Wait.ToBitmap()
 
@@ -344,10 +344,10 @@ Partial Public Class SettingsForm
             If e.KeyChar = Space(1) Then
                 FormShowPosition()
                 State.AnchorPoint = _mainWindow.Location
-                If State.IsDragging Then
+                If State.IsBuildingMenu Then
                     _mainWindow.ButtonRun.BackgroundImage = My.Resources.Normal.ToBitmap()
 
-                    State.IsHovering = True
+                    State.IsBuildCancelled = True
 
                     TrayContextMenu.Close()
 
@@ -355,11 +355,11 @@ Partial Public Class SettingsForm
                     If Not State.IsPressed Then
                         _mainWindow.ButtonRun.BackgroundImage = My.Resources.Run.ToBitmap()
 
-                        State.IsHovering = False
+                        State.IsBuildCancelled = False
 
                         State.IsPressed = True
 
-                        State.IsDragging = True
+                        State.IsBuildingMenu = True
 
                         If BackupSettings.CacheModeFlag And Not State.IsLoaded Then
 
@@ -367,7 +367,7 @@ Partial Public Class SettingsForm
 
                             State.PressedButtons = MouseButtons.None
 
-                            ActionMenuItems.Size = New Size(CInt(Screen.FromPoint(Control.MousePosition).Bounds.Width / 3), CInt(Screen.FromPoint(Control.MousePosition).Bounds.Height / 5))
+                            ParamForm.Size = New Size(CInt(Screen.FromPoint(Control.MousePosition).Bounds.Width / 3), CInt(Screen.FromPoint(Control.MousePosition).Bounds.Height / 5))
 
                             TrayContextMenu.Show(Control.MousePosition)
 
@@ -384,7 +384,7 @@ Partial Public Class SettingsForm
                         TrayContextMenu.BackColor = SystemColors.Control
                         TrayContextMenu.ForeColor = SystemColors.ControlText
 
-                        State.IsDragging = False
+                        State.IsBuildingMenu = False
 
                         _mainWindow.ButtonRun.BackgroundImage = My.Resources.Wait.ToBitmap()
 

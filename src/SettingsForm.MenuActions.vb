@@ -10,7 +10,7 @@ Partial Public Class SettingsForm
 
 #Region "Exit"
 
-    Private Sub HandleFormClosed(sender As Object, e As EventArgs) Handles ButtonExit.Click
+    Private Sub ExitProgram(sender As Object, e As EventArgs) Handles ButtonExit.Click
 
         Try
             ' Unhooking is kept in its own Try so that a failure here cannot skip the hotkey
@@ -28,7 +28,7 @@ Partial Public Class SettingsForm
         Try
             ' The hotkey is released before the forms close, using the same id that WndProc
             ' checks.
-            Messages.ReleaseHotKey(State.Level)
+            Messages.ReleaseHotKey(State.HotKeyId)
             _optionsForm.Close()
             _mainWindow.Close()
             ' Because End runs in Finally, the process ends even if one of the Close calls throws.
@@ -72,7 +72,7 @@ Partial Public Class SettingsForm
                 _mainWindow.ButtonRun.BackgroundImage = My.Resources.Normal.ToBitmap()
             End If
 
-            MouseBtnStatus()
+            CloseProgramMenu()
 
             ' With AutoClose False the menu stays open until it is closed in code.
             ProgramMenu = New ContextMenuStrip
@@ -89,7 +89,7 @@ Partial Public Class SettingsForm
                 ProgramMenu.ForeColor = SystemColors.ControlText
                 ProgramMenu.Renderer = Nothing
             Else
-                ProgramMenu.BackColor = _highlightColor
+                ProgramMenu.BackColor = _darkBackColor
                 ProgramMenu.ForeColor = SystemColors.HighlightText
                 ProgramMenu.Renderer = New MenuRenderer
             End If
@@ -101,24 +101,24 @@ Partial Public Class SettingsForm
             ' block still resets the state.
             If State.PressedButtons = MouseButtons.Right Then
                 '_____開く_____開く_________________________________________________
-                EditItem = New KeyAwareMenuItem
-                EditItem.Image = tmp.Image
-                EditItem.Text = App.GetMessage(1)
-                EditItem.ToolTipText = tmp.ToolTipText
+                RunWithParamItem = New KeyAwareMenuItem
+                RunWithParamItem.Image = tmp.Image
+                RunWithParamItem.Text = App.GetMessage(1)
+                RunWithParamItem.ToolTipText = tmp.ToolTipText
 
                 If BackupSettings.DarkModeFlag = False Then
-                    EditItem.BackColor = SystemColors.Control
-                    EditItem.ForeColor = SystemColors.ControlText
+                    RunWithParamItem.BackColor = SystemColors.Control
+                    RunWithParamItem.ForeColor = SystemColors.ControlText
                 Else
-                    EditItem.BackColor = _highlightColor
-                    EditItem.ForeColor = SystemColors.HighlightText
+                    RunWithParamItem.BackColor = _darkBackColor
+                    RunWithParamItem.ForeColor = SystemColors.HighlightText
                 End If
 
-                AddHandler EditItem.Click, AddressOf EditTarget
-                ProgramMenu.Items.Add(EditItem)
+                AddHandler RunWithParamItem.Click, AddressOf RunWithParameters
+                ProgramMenu.Items.Add(RunWithParamItem)
 
                 '_____プロパティ_____プロパティ_____________________________________
-                ActionMenuItems.LabelTargetExe.Text = tmp.ToolTipText
+                ParamForm.LabelTargetExe.Text = tmp.ToolTipText
 
                 RunAsAdminItem = New KeyAwareMenuItem
                 RunAsAdminItem.Image = tmp.Image
@@ -129,7 +129,7 @@ Partial Public Class SettingsForm
                     RunAsAdminItem.BackColor = SystemColors.Control
                     RunAsAdminItem.ForeColor = SystemColors.ControlText
                 Else
-                    RunAsAdminItem.BackColor = _highlightColor
+                    RunAsAdminItem.BackColor = _darkBackColor
                     RunAsAdminItem.ForeColor = SystemColors.HighlightText
                 End If
 
@@ -146,7 +146,7 @@ Partial Public Class SettingsForm
                         OpenFolderItem.BackColor = SystemColors.Control
                         OpenFolderItem.ForeColor = SystemColors.ControlText
                     Else
-                        OpenFolderItem.BackColor = _highlightColor
+                        OpenFolderItem.BackColor = _darkBackColor
                         OpenFolderItem.ForeColor = SystemColors.HighlightText
                     End If
 
@@ -156,7 +156,7 @@ Partial Public Class SettingsForm
 
                 ProgramMenu.Show(MousePosition)
                 ProgramMenu.Focus()
-                ' Items(0) always exists here, because EditItem is added first in this branch.
+                ' Items(0) always exists here, because RunWithParamItem is added first in this branch.
                 ProgramMenu.Items(0).Select()
                 ProgramMenu.BackColor = SystemColors.Control
                 ProgramMenu.ForeColor = SystemColors.ControlText
@@ -225,7 +225,7 @@ Partial Public Class SettingsForm
 
     Private Sub HandleRunMouseDown(sender As System.Object, e As System.Windows.Forms.MouseEventArgs)
         ' キーを離した状態にする
-        Call MouseBtnStatus()
+        Call CloseProgramMenu()
 
         ' ボタンの種類により
         If e.Button = MouseButtons.Right Then
@@ -237,44 +237,44 @@ Partial Public Class SettingsForm
         End If
     End Sub
 
-    Private Sub EditTarget(sender As Object, e As EventArgs)
+    Private Sub RunWithParameters(sender As Object, e As EventArgs)
 
 
         ' キーを離した状態にする
-        Call MouseBtnStatus()
+        Call CloseProgramMenu()
 
         ' The dialog is set topmost before it is shown modally over this form.
-        ActionMenuItems.TopMost = True
+        ParamForm.TopMost = True
 
         ' 開く
-        If ActionMenuItems.ShowDialog(Me) = DialogResult.OK Then
+        If ParamForm.ShowDialog(Me) = DialogResult.OK Then
             ' 実行中のアプリケーションを起動するパスに変換します
             Dim RunTime As String
             Try
                 '_____ショートカットの場合_____
-                If LCase(System.IO.Path.GetExtension(ActionMenuItems.LabelTargetExe.Text)) = ".lnk" Then
+                If LCase(System.IO.Path.GetExtension(ParamForm.LabelTargetExe.Text)) = ".lnk" Then
                     ' ショートカットを起動する
                     Dim wshell As New WshShell
                     Dim sc1 As IWshShortcut
                     Dim RunPath = ""
                     Dim Path1 = ""
 
-                    sc1 = wshell.CreateShortcut(ActionMenuItems.LabelTargetExe.Text)
+                    sc1 = wshell.CreateShortcut(ParamForm.LabelTargetExe.Text)
                     RunPath = sc1.TargetPath
 
                     If String.IsNullOrEmpty(RunPath) Then
                         ' 空白の場合はショートカットのパス
-                        RunTime = ActionMenuItems.LabelTargetExe.Text
+                        RunTime = ParamForm.LabelTargetExe.Text
                     Else
                         If File.Exists(RunPath) Then
                             ' 存在する場合はショートカットのパス
-                            RunTime = ActionMenuItems.LabelTargetExe.Text
+                            RunTime = ParamForm.LabelTargetExe.Text
                         Else
                             ' 存在しない場合は (x86) を取り除く
                             Path1 = Replace(RunPath, " (x86)", "")
                             If File.Exists(Path1) = False Then
                                 If Directory.Exists(Path1) Then
-                                    RunTime = ActionMenuItems.LabelTargetExe.Text
+                                    RunTime = ParamForm.LabelTargetExe.Text
                                 Else
                                     Throw New FileNotFoundException
                                 End If
@@ -285,7 +285,7 @@ Partial Public Class SettingsForm
                     End If
                 Else
                     '_____ショートカット以外_____
-                    RunTime = ActionMenuItems.LabelTargetExe.Text
+                    RunTime = ParamForm.LabelTargetExe.Text
                     If File.Exists(RunTime) = False Then
                         If Directory.Exists(RunTime) = False Then
                             Throw New FileNotFoundException
@@ -295,7 +295,7 @@ Partial Public Class SettingsForm
 
                 ' The dialog's parameters are passed as arguments. When the .lnk itself is
                 ' started, they go to the shortcut rather than to a resolved target.
-                Process.Start(RunTime, ActionMenuItems.TextBoxParam.Text)
+                Process.Start(RunTime, ParamForm.TextBoxParam.Text)
             Catch ex As Exception
                 Messages.ShowMessage(ex.Message, MessageBoxIcon.Warning)
             End Try
@@ -313,7 +313,7 @@ Partial Public Class SettingsForm
 
         Try
             '_____ボタンをnoramlに表示_____ボタンをnoramlに表示______________
-            Call MouseBtnStatus()
+            Call CloseProgramMenu()
 
             '_____実行中のアプリケーションを起動するパスに変換_____
             If LCase(System.IO.Path.GetExtension(tmp.ToolTipText)) = ".lnk" Then
@@ -384,7 +384,7 @@ Partial Public Class SettingsForm
 
             '_____拡張子以外_____
             If ExceptApp = False Then
-                LastFolder = DisplayOption.GetAssociatedProgramPath(tmpresult)
+                LastFolder = ProgramLocator.GetAssociatedProgramPath(tmpresult)
                 psi.FileName = LastFolder
                 '_____ファイル・フォルダを引数に指定_____
                 psi.Arguments = """" & tmpresult & """"
@@ -407,7 +407,7 @@ Partial Public Class SettingsForm
         Try
 
             '_____ボタンをnoramlに表示_____ボタンをnoramlに表示________________
-            Call MouseBtnStatus()
+            Call CloseProgramMenu()
             Dim RunPath As String
 
             Dim wshell As New WshShell
@@ -455,24 +455,24 @@ Partial Public Class SettingsForm
 
         Dim hwnd As IntPtr
         Try
-            ' &H312 is WM_HOTKEY. WParam carries the hotkey id, which must match the State.Level
-            ' id that HandleFormClosed releases.
-            If m.Msg = &H312 And m.WParam.ToInt64 = State.Level Then
-                Call MouseBtnStatus()
+            ' &H312 is WM_HOTKEY. WParam carries the hotkey id, which must match the State.HotKeyId
+            ' id that ExitProgram releases.
+            If m.Msg = &H312 And m.WParam.ToInt64 = State.HotKeyId Then
+                Call CloseProgramMenu()
 
                 State.LastButtons = MouseButtons.Left
                 State.AnchorPoint = _mainWindow.Location
 
-                ' While IsDragging is True the menu is mid-opening, so a hotkey arriving then
+                ' While IsBuildingMenu is True the menu is mid-opening, so a hotkey arriving then
                 ' closes the menu instead of opening it again.
-                If State.IsDragging = True Then
+                If State.IsBuildingMenu = True Then
                     ''_____ボタンをnoramlに戻す_____ボタンをnoramlに戻す______________
                     If BackupSettings.ShowMode = 1 Then
                         NotifyIconTray.Icon = My.Resources.Normal
                     Else
                         _mainWindow.ButtonRun.BackgroundImage = My.Resources.Normal.ToBitmap()
                     End If
-                    State.IsHovering = True
+                    State.IsBuildCancelled = True
                     ' 閉じる
                     TrayContextMenu.Close()
                 Else
@@ -485,11 +485,11 @@ Partial Public Class SettingsForm
                         Else
                             _mainWindow.ButtonRun.BackgroundImage = My.Resources.Run.ToBitmap()
                         End If
-                        State.IsHovering = False
+                        State.IsBuildCancelled = False
 
                         State.IsPressed = True
 
-                        State.IsDragging = True
+                        State.IsBuildingMenu = True
                         ' 表示
                         Me.Activate()
 
@@ -501,7 +501,7 @@ Partial Public Class SettingsForm
                             State.IsMouseDown = False
                             State.PressedButtons = MouseButtons.None
                             '_____リサイズ_____
-                            ActionMenuItems.Size = New Size(CInt(Screen.FromPoint(MousePosition).Bounds.Width / 3), CInt(Screen.FromPoint(MousePosition).Bounds.Height / 5))
+                            ParamForm.Size = New Size(CInt(Screen.FromPoint(MousePosition).Bounds.Width / 3), CInt(Screen.FromPoint(MousePosition).Bounds.Height / 5))
                             TrayContextMenu.Show(MousePosition)
                         Else
                             App.ResetMenu()
@@ -515,7 +515,7 @@ Partial Public Class SettingsForm
                         TrayContextMenu.BackColor = SystemColors.Control
                         TrayContextMenu.ForeColor = SystemColors.ControlText
 
-                        State.IsDragging = False
+                        State.IsBuildingMenu = False
                         If BackupSettings.ShowMode = 1 Then
                             NotifyIconTray.Icon = My.Resources.Wait
                         Else
@@ -549,7 +549,7 @@ Partial Public Class SettingsForm
 
 #Region "Menu Event"
 
-    Private Sub HandleMenuClosing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles TrayContextMenu.Opening
+    Private Sub HandleMenuOpening(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles TrayContextMenu.Opening
         ' Focus is set as the menu opens so key presses reach it.
         Try
             ' キーのフォーカスをセット

@@ -525,7 +525,7 @@ Partial Public Class SettingsForm
             App.CopySettings(Serial, BackupSettings)
 
             '設定を反映
-            ApplyStartupSettings(BackupSettings, True)
+            ApplySettings(BackupSettings, True)
 
             '入力確定対象のフォント
             _mainWindow.ApplyScale(State.Scale)
@@ -552,16 +552,16 @@ Partial Public Class SettingsForm
             _mainWindow.ButtonRun.BackgroundImage = My.Resources.Run.ToBitmap()
             NotifyIconTray.Icon = My.Resources.Run
 
-            State.IsHovering = False
+            State.IsBuildCancelled = False
             ' These flags stay set only while ResetMenu rebuilds the menu. The Run icon is shown
             ' for that time, and the Normal icon once the rebuild returns.
             State.IsPressed = True
-            State.IsDragging = True
+            State.IsBuildingMenu = True
 
             App.ResetMenu()
 
             State.IsPressed = False
-            State.IsDragging = False
+            State.IsBuildingMenu = False
             'process/デスクトップのアイコンを変更
             _mainWindow.ButtonRun.BackgroundImage = My.Resources.Normal.ToBitmap()
             NotifyIconTray.Icon = My.Resources.Normal
@@ -586,7 +586,7 @@ Partial Public Class SettingsForm
             App.CopySettings(BackupSettings, Serial)
 
             ' False is passed here, where OK passes True, with the restored settings.
-            ApplyStartupSettings(BackupSettings, False)
+            ApplySettings(BackupSettings, False)
 
         Catch ex As Exception
 

@@ -59,10 +59,10 @@ Partial Public Class SettingsForm
         ' own path there, so the recursion can list its children.
         For Each dirPath In IO.Directory.GetDirectories(parentItem.ToolTipText, "*", IO.SearchOption.TopDirectoryOnly)
 
-          ' Building stops as soon as State.IsHovering is set. The entries gathered so far are
+          ' Building stops as soon as State.IsBuildCancelled is set. The entries gathered so far are
           ' still sorted and added, and the rest are dropped. The DoEvents calls in these loops
           ' let pending UI events run, and those events can change this flag mid-build.
-          If State.IsHovering = True Then
+          If State.IsBuildCancelled = True Then
             Exit For
           End If
 
@@ -177,7 +177,7 @@ Partial Public Class SettingsForm
           '----------------------------------------------------------
           For Each folderPath In dirPaths
 
-            If State.IsHovering = True Then
+            If State.IsBuildCancelled = True Then
               Exit For
             End If
 
@@ -227,7 +227,7 @@ Partial Public Class SettingsForm
               '  背景色を変える
               '----------------------------------------------------------
               If BackupSettings.DarkModeFlag = True Then
-                folderItem.BackColor = _highlightColor
+                folderItem.BackColor = _darkBackColor
                 folderItem.ForeColor = SystemColors.HighlightText
               End If
               '----------------------------------------------------------
@@ -246,10 +246,10 @@ Partial Public Class SettingsForm
               System.Windows.Forms.Application.DoEvents()
 
             Catch emex As OutOfMemoryException
-              ' Out-of-memory ends only the current entry. The message is shown, dragging is
+              ' Out-of-memory ends only the current entry. The message is shown, IsBuildingMenu is
               ' cleared and the loop moves on. Any other exception skips the entry silently.
               Messages.ShowMessage(App.GetMessage(303), MessageBoxIcon.Error)
-              State.IsDragging = False
+              State.IsBuildingMenu = False
             Catch ex As Exception
             End Try
 
@@ -272,7 +272,7 @@ Partial Public Class SettingsForm
         '----------------------------------------------------------
         For Each filePath In IO.Directory.GetFiles(parentItem.ToolTipText)
 
-          If State.IsHovering = True Then
+          If State.IsBuildCancelled = True Then
             Exit For
           End If
 
@@ -395,7 +395,7 @@ Partial Public Class SettingsForm
           '----------------------------------------------------------
           For Each itemPath In filePaths
 
-            If State.IsHovering = True Then
+            If State.IsBuildCancelled = True Then
               Exit For
             End If
 
@@ -420,7 +420,7 @@ Partial Public Class SettingsForm
               fileIcon.Dispose()
 
               If BackupSettings.DarkModeFlag = True Then
-                fileItem.BackColor = _highlightColor
+                fileItem.BackColor = _darkBackColor
                 fileItem.ForeColor = SystemColors.HighlightText
               End If
 
@@ -450,9 +450,9 @@ Partial Public Class SettingsForm
 
             Catch emex As OutOfMemoryException
               Messages.ShowMessage(App.GetMessage(303), MessageBoxIcon.Error)
-              ' As with folders, out-of-memory skips the entry and clears dragging, and other
+              ' As with folders, out-of-memory skips the entry and clears IsBuildingMenu, and other
               ' exceptions are ignored.
-              State.IsDragging = False
+              State.IsBuildingMenu = False
             Catch ex As Exception
             End Try
           Next
@@ -510,17 +510,17 @@ Partial Public Class SettingsForm
     '
     '
     '----------------------------------------------------------
-    Private Sub MouseBtnStatus()
+    Private Sub CloseProgramMenu()
 
       Dim removed As Boolean = False
       Try
         '----------------------------------------------------------
         ' メインメニュー
         '----------------------------------------------------------
-        If Not IsNothing(EditItem) Then
+        If Not IsNothing(RunWithParamItem) Then
           ' RemoveHandler for a handler that is not attached does nothing. Calling this sub twice
           ' is therefore harmless apart from closing the menu again.
-          RemoveHandler EditItem.Click, AddressOf EditTarget
+          RemoveHandler RunWithParamItem.Click, AddressOf RunWithParameters
           removed = True
         End If
         '----------------------------------------------------------

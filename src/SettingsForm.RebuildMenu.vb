@@ -27,7 +27,7 @@ Partial Public Class SettingsForm
 			ReDim names(0)
 			ReDim dates(0)
 			For Each folderPath As String In Directory.GetDirectories(BackupSettings.StartPath, "*", SearchOption.TopDirectoryOnly)
-				If State.IsHovering = True Then Exit For
+				If State.IsBuildCancelled = True Then Exit For
 				currentFolder = New DirectoryInfo(folderPath)
 				If currentFolder.Exists Then
 
@@ -59,7 +59,7 @@ Partial Public Class SettingsForm
 					End Select
 
 					itemCount += 1
-					' DoEvents lets IsHovering change during a long scan, so the check at the top
+					' DoEvents lets IsBuildCancelled change during a long scan, so the check at the top
 					' of the loop can cut the scan short.
 					Application.DoEvents()
 				Else
@@ -89,7 +89,7 @@ Partial Public Class SettingsForm
 			' Cycle through our folders and save each one as a sub item under our Folder main item
 			For Each folder As String In folderPaths
 
-				If State.IsHovering = True Then Exit For
+				If State.IsBuildCancelled = True Then Exit For
 
 				' An empty or Nothing entry marks the end of the filled slots, such as the
 				' leftover slot when there are no folders.
@@ -119,7 +119,7 @@ Partial Public Class SettingsForm
 					folderItem.Enabled = True
 
 					If BackupSettings.DarkModeFlag = True Then
-						folderItem.BackColor = _highlightColor
+						folderItem.BackColor = _darkBackColor
 						folderItem.ForeColor = SystemColors.HighlightText
 					End If
 
@@ -134,10 +134,10 @@ Partial Public Class SettingsForm
 
 				Catch memoryError As OutOfMemoryException
 
-					' Out of memory shows message 303 and clears IsDragging, then goes on with the
+					' Out of memory shows message 303 and clears IsBuildingMenu, then goes on with the
 					' next folder.
 					Messages.ShowMessage(App.GetMessage(303), MessageBoxIcon.Error)
-					State.IsDragging = False
+					State.IsBuildingMenu = False
 
 				Catch itemError As Exception
 					Messages.ShowMessage(itemError.Message, MessageBoxIcon.Error)
@@ -154,7 +154,7 @@ Partial Public Class SettingsForm
 			ReDim extensions(0)
 			For Each filePath As String In Directory.GetFiles(BackupSettings.StartPath)
 
-				If State.IsHovering = True Then Exit For
+				If State.IsBuildCancelled = True Then Exit For
 
 				currentFile = New FileInfo(filePath)
 
@@ -213,7 +213,7 @@ Partial Public Class SettingsForm
 
 			For Each entryPath As String In filePaths
 
-				If State.IsHovering = True Then Exit For
+				If State.IsBuildCancelled = True Then Exit For
 
 				If String.IsNullOrEmpty(entryPath) Then Exit For
 
@@ -228,7 +228,7 @@ Partial Public Class SettingsForm
 					fileIcon.Dispose()
 
 					If BackupSettings.DarkModeFlag = True Then
-						fileItem.BackColor = _highlightColor
+						fileItem.BackColor = _darkBackColor
 						fileItem.ForeColor = SystemColors.HighlightText
 					End If
 
@@ -257,7 +257,7 @@ Partial Public Class SettingsForm
 					Application.DoEvents()
 				Catch e As OutOfMemoryException
 					Messages.ShowMessage(App.GetMessage(303), MessageBoxIcon.Error)
-					State.IsDragging = False
+					State.IsBuildingMenu = False
 				Catch e As Exception
 					' Other errors for one file are reported, and the loop goes on with the next
 					' file.
@@ -269,10 +269,10 @@ Partial Public Class SettingsForm
 			' afterwards either way.
 			If State.IsLoaded = False Then TrayContextMenu.Show(MousePosition)
 
-			If State.IsHovering = True Then
+			If State.IsBuildCancelled = True Then
 				If State.IsLoaded = True Then
 					If BackupSettings.CacheModeFlag = True Then
-						' Message 212 appears only when hovering cut short a load while cache mode
+						' Message 212 appears only when a cancel cut short a load while cache mode
 						' is on.
 						Messages.ShowMessage(App.GetMessage(212), MessageBoxIcon.Exclamation)
 					End If

@@ -42,7 +42,7 @@ Partial Public Class SettingsForm
                 objForeColor = SystemColors.ControlText
             Else
 
-                Using TabbrushBack As New SolidBrush(_highlightColor)
+                Using TabbrushBack As New SolidBrush(_darkBackColor)
                     objGraphics.FillRectangle(TabbrushBack, e.Bounds)
                 End Using
                 objForeColor = SystemColors.HighlightText
@@ -114,22 +114,23 @@ Partial Public Class SettingsForm
     ''' タスクトレイ上のアイコンへのクリック処理
     ''' </summary>
     Private Sub CmShowTasktrayMenuClk(sender As Object, e As MouseEventArgs) Handles NotifyIconTray.MouseClick
-        ' A left click acts as a toggle. While dragging it resets the icon. When not pressed it
-        ' opens the menu. Otherwise it closes the menu. A right click opens the settings window.
+        ' A left click acts as a toggle. While the menu is built it cancels the build. When not
+        ' pressed it opens the menu. Otherwise it closes the menu. A right click opens the settings
+        ' window.
         Try
 
             If e.Button = MouseButtons.Left Then
                 'マウス左クリック
-                If State.IsDragging Then
+                If State.IsBuildingMenu Then
                     NotifyIconTray.Icon = My.Resources.Normal
-                    State.IsHovering = True
+                    State.IsBuildCancelled = True
                     TrayContextMenu.Close()
                 ElseIf Not State.IsPressed Then
 
                     NotifyIconTray.Icon = My.Resources.Run
-                    State.IsHovering = False
+                    State.IsBuildCancelled = False
                     State.IsPressed = True
-                    State.IsDragging = True
+                    State.IsBuildingMenu = True
 
 
                     ' In cache mode, before loading, the menu is shown directly at the cursor.
@@ -140,7 +141,7 @@ Partial Public Class SettingsForm
 
                         ' The size is a third of the screen width by a fifth of its height, on the
                         ' screen under the cursor. On 1920x1080 that is 640x216.
-                        ActionMenuItems.Size = New Size(CInt(Screen.FromPoint(MousePosition).Bounds.Width / 3), CInt(Screen.FromPoint(MousePosition).Bounds.Height / 5))
+                        ParamForm.Size = New Size(CInt(Screen.FromPoint(MousePosition).Bounds.Width / 3), CInt(Screen.FromPoint(MousePosition).Bounds.Height / 5))
 
                         TrayContextMenu.Show(MousePosition)
                     Else
@@ -150,9 +151,9 @@ Partial Public Class SettingsForm
                     TrayContextMenu.BackColor = SystemColors.Control
                     TrayContextMenu.ForeColor = SystemColors.ControlText
 
-                    ' The drag flag is cleared once the menu has been shown or reset. IsPressed
+                    ' IsBuildingMenu is cleared once the menu has been shown or reset. IsPressed
                     ' stays set, so the next left click takes the close branch.
-                    State.IsDragging = False
+                    State.IsBuildingMenu = False
 
                     NotifyIconTray.Icon = My.Resources.Wait
 
@@ -166,7 +167,7 @@ Partial Public Class SettingsForm
 
             ElseIf e.Button = MouseButtons.Right Then
 
-                Messages.ReleaseHotKey(State.Level)
+                Messages.ReleaseHotKey(State.HotKeyId)
 
                 ' Loads the saved settings into the controls before the window is shown, so it
                 ' opens with the stored values.

@@ -19,23 +19,23 @@ Partial Public Class SettingsForm
     Friend Const ModeTasktray = 0
     Friend Const ModeIcon = 1
 
-    Friend ShortcutKeys As NativeMethods
+    Friend Native As NativeMethods
     Friend Messages As AppHelper
     Friend App As MenuConfig
-    Friend DisplayOption As AssociatedProgramLocator
+    Friend ProgramLocator As AssociatedProgramLocator
     Friend State As MenuConfig.RuntimeState
     Friend BackupSettings As MenuConfig.AppSettings
     Friend Serial As MenuConfig.AppSettings
 
-    Dim _darkModeEnabled As Boolean
-    Dim _highlightColor As System.Drawing.Color
+    Dim _isLoading As Boolean
+    Dim _darkBackColor As System.Drawing.Color
 
     Dim _mainWindow As MenuButtonForm
     Dim _optionsForm As RegistrationForm
 
-    Friend ActionMenuItems As ParamInputForm
+    Friend ParamForm As ParamInputForm
     Friend ProgramMenu As System.Windows.Forms.ContextMenuStrip
-    Friend EditItem As KeyAwareMenuItem
+    Friend RunWithParamItem As KeyAwareMenuItem
     Friend RunAsAdminItem As KeyAwareMenuItem
     Friend OpenFolderItem As KeyAwareMenuItem
 

@@ -56,7 +56,7 @@ Public Class JobTests
                                                   dialog.TextBoxParam.Text = "one two"
                                                   dialog.ButtonOK.PerformClick()
                                               End Sub)
-                 form.EditItem.PerformClick()
+                 form.RunWithParamItem.PerformClick()
 
                  Assert.Equal("one two", WaitForText(Path.Combine(root, "args.txt")))
              End Sub)
@@ -83,7 +83,7 @@ Public Class JobTests
                      Assert.Equal("", WaitForText(Path.Combine(root, "tool.txt")))
                      Assert.Equal(Path.Combine(root, "Menu", "my  doc.apptest"), WaitForText(Path.Combine(root, "opened.txt")))
                      Assert.Empty(Shown(form))
-                     Assert.Equal("", form.DisplayOption.GetAssociatedProgramPath(Path.Combine(root, "Menu", "noext")))
+                     Assert.Equal("", form.ProgramLocator.GetAssociatedProgramPath(Path.Combine(root, "Menu", "noext")))
                  Finally
                      Microsoft.Win32.Registry.ClassesRoot.DeleteSubKeyTree(".apptest", False)
                      Microsoft.Win32.Registry.ClassesRoot.DeleteSubKeyTree("AppTestFile", False)
@@ -156,9 +156,9 @@ Public Class JobTests
                  form.ButtonOK.PerformClick()
                  Assert.Empty(Shown(form))
 
-                 SendHotKey(form, form.State.Level)
+                 SendHotKey(form, form.State.HotKeyId)
                  Assert.True(form.TrayContextMenu.Visible)
-                 SendHotKey(form, form.State.Level)
+                 SendHotKey(form, form.State.HotKeyId)
                  Assert.False(form.TrayContextMenu.Visible)
              End Sub)
     End Sub
