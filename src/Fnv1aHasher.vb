@@ -5,15 +5,15 @@ Module Fnv1aHasher
     ''' <param name="InputSource">String to hash</param>
     ''' <returns>unsigned int : Hash</returns>
     Friend Function ComputeHash(InputSource As String) As UInt32
-        Dim FVA As UInt32 = 2166136261UI
+        Dim hash As UInt32 = 2166136261UI
         ' Nothing hashes the same as an empty string.
         If InputSource IsNot Nothing Then
             For i As Integer = 0 To InputSource.Length - 1
                 ' Hashes whole UTF-16 code units, not UTF-8 bytes. The product is taken in 64 bits
                 ' and cut to 32, since a UInteger multiply that overflows throws.
-                FVA = CUInt(((CUInt(AscW(InputSource(i))) Xor FVA) * 16777619UL) And &HFFFFFFFFUL)
+                hash = CUInt(((CUInt(AscW(InputSource(i))) Xor hash) * 16777619UL) And &HFFFFFFFFUL)
             Next
         End If
-        Return FVA
+        Return hash
     End Function
 End Module

@@ -4,7 +4,7 @@ Partial Public Class SettingsForm
     '******************************************************************
     Private Sub FormLoad(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
-        Dim ErrMessage As New Dictionary(Of String, String)()
+        Dim settingsMap As New Dictionary(Of String, String)()
         Try
 
             Messages = New AppHelper(Me)
@@ -94,10 +94,10 @@ Partial Public Class SettingsForm
             End If
 
             '重要、頻繁に使う設定ファイルの値をいれておく
-            If Not Messages.TryReadSettings(State.SettingsFilePath, ErrMessage, True) Then
+            If Not Messages.TryReadSettings(State.SettingsFilePath, settingsMap, True) Then
                 Messages.ShowMessage(App.GetMessage(301), MessageBoxIcon.Exclamation)
             Else
-                App.CopySettings(App.LoadSettings(ErrMessage), BackupSettings)
+                App.CopySettings(App.LoadSettings(settingsMap), BackupSettings)
             End If
 
             ' Serial gets a copy of the settings whether or not the file was read.

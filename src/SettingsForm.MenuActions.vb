@@ -61,7 +61,7 @@ Partial Public Class SettingsForm
 
     Private Sub HandleRun(ByVal sender As Object, ByVal e As EventArgs)
 
-        Dim tmp = DirectCast(sender, KeyAwareMenuItem)
+        Dim item = DirectCast(sender, KeyAwareMenuItem)
 
         Try
 
@@ -102,9 +102,9 @@ Partial Public Class SettingsForm
             If State.PressedButtons = MouseButtons.Right Then
                 '_____開く_____開く_________________________________________________
                 RunWithParamItem = New KeyAwareMenuItem
-                RunWithParamItem.Image = tmp.Image
+                RunWithParamItem.Image = item.Image
                 RunWithParamItem.Text = App.GetMessage(1)
-                RunWithParamItem.ToolTipText = tmp.ToolTipText
+                RunWithParamItem.ToolTipText = item.ToolTipText
 
                 If BackupSettings.DarkModeFlag = False Then
                     RunWithParamItem.BackColor = SystemColors.Control
@@ -118,12 +118,12 @@ Partial Public Class SettingsForm
                 ProgramMenu.Items.Add(RunWithParamItem)
 
                 '_____プロパティ_____プロパティ_____________________________________
-                ParamForm.LabelTargetExe.Text = tmp.ToolTipText
+                ParamForm.LabelTargetExe.Text = item.ToolTipText
 
                 RunAsAdminItem = New KeyAwareMenuItem
-                RunAsAdminItem.Image = tmp.Image
+                RunAsAdminItem.Image = item.Image
                 RunAsAdminItem.Text = App.GetMessage(2)
-                RunAsAdminItem.ToolTipText = tmp.ToolTipText
+                RunAsAdminItem.ToolTipText = item.ToolTipText
 
                 If BackupSettings.DarkModeFlag = False Then
                     RunAsAdminItem.BackColor = SystemColors.Control
@@ -137,11 +137,11 @@ Partial Public Class SettingsForm
                 ProgramMenu.Items.Add(RunAsAdminItem)
 
                 '_____ショートカットの先のフォルダを開く___________________________
-                If LCase(System.IO.Path.GetExtension(tmp.ToolTipText)) = ".lnk" Then
+                If LCase(System.IO.Path.GetExtension(item.ToolTipText)) = ".lnk" Then
                     OpenFolderItem = New KeyAwareMenuItem
-                    OpenFolderItem.Image = tmp.Image
+                    OpenFolderItem.Image = item.Image
                     OpenFolderItem.Text = App.GetMessage(3)
-                    OpenFolderItem.ToolTipText = tmp.ToolTipText
+                    OpenFolderItem.ToolTipText = item.ToolTipText
                     If BackupSettings.DarkModeFlag = False Then
                         OpenFolderItem.BackColor = SystemColors.Control
                         OpenFolderItem.ForeColor = SystemColors.ControlText
@@ -162,47 +162,47 @@ Partial Public Class SettingsForm
                 ProgramMenu.ForeColor = SystemColors.ControlText
 
             ElseIf State.PressedButtons = MouseButtons.Left Then
-                If LCase(System.IO.Path.GetExtension(tmp.ToolTipText)) = ".lnk" Then
+                If LCase(System.IO.Path.GetExtension(item.ToolTipText)) = ".lnk" Then
                     Dim wshell As New WshShell
 
-                    Dim sc1 As IWshShortcut
+                    Dim shortcut As IWshShortcut
                     Dim RunPath = ""
-                    Dim Path1 = ""
+                    Dim pathWithoutX86 = ""
 
-                    sc1 = wshell.CreateShortcut(tmp.ToolTipText)
+                    shortcut = wshell.CreateShortcut(item.ToolTipText)
                     ' A shortcut with an empty TargetPath is started as the .lnk itself.
-                    If String.IsNullOrEmpty(sc1.TargetPath) Then
-                        RunPath = tmp.ToolTipText
+                    If String.IsNullOrEmpty(shortcut.TargetPath) Then
+                        RunPath = item.ToolTipText
                     Else
-                        If File.Exists(sc1.TargetPath) Then
-                            RunPath = tmp.ToolTipText
+                        If File.Exists(shortcut.TargetPath) Then
+                            RunPath = item.ToolTipText
                         Else
                             ' When the shortcut target is missing, the " (x86)" part is dropped
                             ' and the path is tried again. For example, "C:\Program Files
                             ' (x86)\X\x.exe" becomes "C:\Program Files\X\x.exe". If that file
                             ' exists it is run directly. If it is an existing folder, the .lnk is
                             ' run instead. Otherwise the launch fails.
-                            Path1 = Replace(sc1.TargetPath, " (x86)", "")
-                            If File.Exists(Path1) = False Then
-                                If Directory.Exists(Path1) Then
-                                    RunPath = tmp.ToolTipText
+                            pathWithoutX86 = Replace(shortcut.TargetPath, " (x86)", "")
+                            If File.Exists(pathWithoutX86) = False Then
+                                If Directory.Exists(pathWithoutX86) Then
+                                    RunPath = item.ToolTipText
                                 Else
                                     Throw New FileNotFoundException
                                 End If
                             Else
-                                RunPath = Path1
+                                RunPath = pathWithoutX86
                             End If
                         End If
                     End If
 
                     Process.Start(RunPath)
                 Else
-                    If File.Exists(tmp.ToolTipText) = False Then
-                        If Directory.Exists(tmp.ToolTipText) = False Then
+                    If File.Exists(item.ToolTipText) = False Then
+                        If Directory.Exists(item.ToolTipText) = False Then
                             Throw New FileNotFoundException
                         End If
                     End If
-                    Process.Start(tmp.ToolTipText)
+                    Process.Start(item.ToolTipText)
                 End If
             End If
 
@@ -249,45 +249,45 @@ Partial Public Class SettingsForm
         ' 開く
         If ParamForm.ShowDialog(Me) = DialogResult.OK Then
             ' 実行中のアプリケーションを起動するパスに変換します
-            Dim RunTime As String
+            Dim launchPath As String
             Try
                 '_____ショートカットの場合_____
                 If LCase(System.IO.Path.GetExtension(ParamForm.LabelTargetExe.Text)) = ".lnk" Then
                     ' ショートカットを起動する
                     Dim wshell As New WshShell
-                    Dim sc1 As IWshShortcut
+                    Dim shortcut As IWshShortcut
                     Dim RunPath = ""
-                    Dim Path1 = ""
+                    Dim pathWithoutX86 = ""
 
-                    sc1 = wshell.CreateShortcut(ParamForm.LabelTargetExe.Text)
-                    RunPath = sc1.TargetPath
+                    shortcut = wshell.CreateShortcut(ParamForm.LabelTargetExe.Text)
+                    RunPath = shortcut.TargetPath
 
                     If String.IsNullOrEmpty(RunPath) Then
                         ' 空白の場合はショートカットのパス
-                        RunTime = ParamForm.LabelTargetExe.Text
+                        launchPath = ParamForm.LabelTargetExe.Text
                     Else
                         If File.Exists(RunPath) Then
                             ' 存在する場合はショートカットのパス
-                            RunTime = ParamForm.LabelTargetExe.Text
+                            launchPath = ParamForm.LabelTargetExe.Text
                         Else
                             ' 存在しない場合は (x86) を取り除く
-                            Path1 = Replace(RunPath, " (x86)", "")
-                            If File.Exists(Path1) = False Then
-                                If Directory.Exists(Path1) Then
-                                    RunTime = ParamForm.LabelTargetExe.Text
+                            pathWithoutX86 = Replace(RunPath, " (x86)", "")
+                            If File.Exists(pathWithoutX86) = False Then
+                                If Directory.Exists(pathWithoutX86) Then
+                                    launchPath = ParamForm.LabelTargetExe.Text
                                 Else
                                     Throw New FileNotFoundException
                                 End If
                             Else
-                                RunTime = Path1
+                                launchPath = pathWithoutX86
                             End If
                         End If
                     End If
                 Else
                     '_____ショートカット以外_____
-                    RunTime = ParamForm.LabelTargetExe.Text
-                    If File.Exists(RunTime) = False Then
-                        If Directory.Exists(RunTime) = False Then
+                    launchPath = ParamForm.LabelTargetExe.Text
+                    If File.Exists(launchPath) = False Then
+                        If Directory.Exists(launchPath) = False Then
                             Throw New FileNotFoundException
                         End If
                     End If
@@ -295,7 +295,7 @@ Partial Public Class SettingsForm
 
                 ' The dialog's parameters are passed as arguments. When the .lnk itself is
                 ' started, they go to the shortcut rather than to a resolved target.
-                Process.Start(RunTime, ParamForm.TextBoxParam.Text)
+                Process.Start(launchPath, ParamForm.TextBoxParam.Text)
             Catch ex As Exception
                 Messages.ShowMessage(ex.Message, MessageBoxIcon.Warning)
             End Try
@@ -306,48 +306,48 @@ Partial Public Class SettingsForm
     Private Sub RunAsAdministrator(sender As Object, e As EventArgs)
 
         Dim psi As New ProcessStartInfo
-        Dim tmp = DirectCast(sender, ToolStripMenuItem)
-        Dim tmpresult, LastFolder As String
-        Dim ItemLength = 0
-        Dim ExceptApp = False
+        Dim item = DirectCast(sender, ToolStripMenuItem)
+        Dim targetPath, LastFolder As String
+        Dim tailLength = 0
+        Dim isExecutable = False
 
         Try
             '_____ボタンをnoramlに表示_____ボタンをnoramlに表示______________
             Call CloseProgramMenu()
 
             '_____実行中のアプリケーションを起動するパスに変換_____
-            If LCase(System.IO.Path.GetExtension(tmp.ToolTipText)) = ".lnk" Then
+            If LCase(System.IO.Path.GetExtension(item.ToolTipText)) = ".lnk" Then
                 ' ショートカットを起動する
                 Dim wshell As New WshShell
-                Dim sc1 As IWshShortcut
+                Dim shortcut As IWshShortcut
                 Dim RunPath = ""
-                Dim Path1 = ""
+                Dim pathWithoutX86 = ""
 
-                sc1 = wshell.CreateShortcut(tmp.ToolTipText)
-                RunPath = sc1.TargetPath
+                shortcut = wshell.CreateShortcut(item.ToolTipText)
+                RunPath = shortcut.TargetPath
 
                 If String.IsNullOrEmpty(RunPath) Then
-                    tmpresult = tmp.ToolTipText
+                    targetPath = item.ToolTipText
                 Else
                     If File.Exists(RunPath) Then
-                        tmpresult = tmp.ToolTipText
+                        targetPath = item.ToolTipText
                     Else
-                        Path1 = Replace(RunPath, " (x86)", "")
-                        If File.Exists(Path1) = False Then
-                            If Directory.Exists(Path1) Then
-                                tmpresult = tmp.ToolTipText
+                        pathWithoutX86 = Replace(RunPath, " (x86)", "")
+                        If File.Exists(pathWithoutX86) = False Then
+                            If Directory.Exists(pathWithoutX86) Then
+                                targetPath = item.ToolTipText
                             Else
                                 Throw New FileNotFoundException
                             End If
                         Else
-                            tmpresult = Path1
+                            targetPath = pathWithoutX86
                         End If
                     End If
                 End If
             Else
-                tmpresult = tmp.ToolTipText
-                If File.Exists(tmpresult) = False Then
-                    If Directory.Exists(tmpresult) = False Then
+                targetPath = item.ToolTipText
+                If File.Exists(targetPath) = False Then
+                    If Directory.Exists(targetPath) = False Then
                         Throw New FileNotFoundException
                     End If
                 End If
@@ -363,33 +363,33 @@ Partial Public Class SettingsForm
             psi.Verb = "runas"
 
             '_____拡張子chk_____
-            ItemLength = (tmpresult.Length - tmpresult.LastIndexOf(".exe", StringComparison.OrdinalIgnoreCase))
+            tailLength = (targetPath.Length - targetPath.LastIndexOf(".exe", StringComparison.OrdinalIgnoreCase))
             ' The extension test works as Length minus LastIndexOf. For "C:\a\b.exe" that is 10 -
             ' 6 = 4, so a result of exactly 4 means the path ends in that extension, in any case.
-            If ItemLength = 4 Then ExceptApp = True
-            ItemLength = (tmpresult.Length - tmpresult.LastIndexOf(".com", StringComparison.OrdinalIgnoreCase))
-            If ItemLength = 4 Then ExceptApp = True
-            ItemLength = (tmpresult.Length - tmpresult.LastIndexOf(".msi", StringComparison.OrdinalIgnoreCase))
-            If ItemLength = 4 Then ExceptApp = True
-            ItemLength = (tmpresult.Length - tmpresult.LastIndexOf(".lnk", StringComparison.OrdinalIgnoreCase))
-            If ItemLength = 4 Then ExceptApp = True
-            ItemLength = (tmpresult.Length - tmpresult.LastIndexOf(".scr", StringComparison.OrdinalIgnoreCase))
-            If ItemLength = 4 Then ExceptApp = True
-            ItemLength = (tmpresult.Length - tmpresult.LastIndexOf(".url", StringComparison.OrdinalIgnoreCase))
-            If ItemLength = 4 Then ExceptApp = True
-            ItemLength = (tmpresult.Length - tmpresult.LastIndexOf(".msc", StringComparison.OrdinalIgnoreCase))
-            If ItemLength = 4 Then ExceptApp = True
-            ItemLength = (tmpresult.Length - tmpresult.LastIndexOf(".cpl", StringComparison.OrdinalIgnoreCase))
-            If ItemLength = 4 Then ExceptApp = True
+            If tailLength = 4 Then isExecutable = True
+            tailLength = (targetPath.Length - targetPath.LastIndexOf(".com", StringComparison.OrdinalIgnoreCase))
+            If tailLength = 4 Then isExecutable = True
+            tailLength = (targetPath.Length - targetPath.LastIndexOf(".msi", StringComparison.OrdinalIgnoreCase))
+            If tailLength = 4 Then isExecutable = True
+            tailLength = (targetPath.Length - targetPath.LastIndexOf(".lnk", StringComparison.OrdinalIgnoreCase))
+            If tailLength = 4 Then isExecutable = True
+            tailLength = (targetPath.Length - targetPath.LastIndexOf(".scr", StringComparison.OrdinalIgnoreCase))
+            If tailLength = 4 Then isExecutable = True
+            tailLength = (targetPath.Length - targetPath.LastIndexOf(".url", StringComparison.OrdinalIgnoreCase))
+            If tailLength = 4 Then isExecutable = True
+            tailLength = (targetPath.Length - targetPath.LastIndexOf(".msc", StringComparison.OrdinalIgnoreCase))
+            If tailLength = 4 Then isExecutable = True
+            tailLength = (targetPath.Length - targetPath.LastIndexOf(".cpl", StringComparison.OrdinalIgnoreCase))
+            If tailLength = 4 Then isExecutable = True
 
             '_____拡張子以外_____
-            If ExceptApp = False Then
-                LastFolder = ProgramLocator.GetAssociatedProgramPath(tmpresult)
+            If isExecutable = False Then
+                LastFolder = ProgramLocator.GetAssociatedProgramPath(targetPath)
                 psi.FileName = LastFolder
                 '_____ファイル・フォルダを引数に指定_____
-                psi.Arguments = """" & tmpresult & """"
+                psi.Arguments = """" & targetPath & """"
             Else
-                psi.FileName = tmpresult
+                psi.FileName = targetPath
             End If
 
             Process.Start(psi)
@@ -403,7 +403,7 @@ Partial Public Class SettingsForm
 
     Private Sub OpenContainingFolder(sender As Object, e As EventArgs)
 
-        Dim tmp = DirectCast(sender, ToolStripMenuItem)
+        Dim item = DirectCast(sender, ToolStripMenuItem)
         Try
 
             '_____ボタンをnoramlに表示_____ボタンをnoramlに表示________________
@@ -411,13 +411,13 @@ Partial Public Class SettingsForm
             Dim RunPath As String
 
             Dim wshell As New WshShell
-            Dim sc1 As IWshShortcut = wshell.CreateShortcut(tmp.ToolTipText)
-            Dim TargetPath As String = sc1.TargetPath
+            Dim shortcut As IWshShortcut = wshell.CreateShortcut(item.ToolTipText)
+            Dim TargetPath As String = shortcut.TargetPath
 
             ' With an empty target, the folder opened is the one holding the .lnk. Otherwise it is
             ' the folder of the target, after the same " (x86)" retry used for launching.
             If String.IsNullOrEmpty(TargetPath) Then
-                RunPath = tmp.ToolTipText
+                RunPath = item.ToolTipText
             Else
                 If File.Exists(TargetPath) Then
                     ' 存在する場合はそのまま
@@ -560,11 +560,11 @@ Partial Public Class SettingsForm
 
     Private Sub HandleMenuKeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
         Try
-            Dim Vmi As Integer = 0
-            Dim i1 As KeyAwareMenuItem = TryCast(sender, KeyAwareMenuItem)
+            Dim menuIndex As Integer = 0
+            Dim menuItem As KeyAwareMenuItem = TryCast(sender, KeyAwareMenuItem)
             ' Keys are handled only for the item that is currently selected.
-            If Not IsNothing(i1) AndAlso i1.Selected Then
-                Vmi = cmGetIndexOfMenu(i1)
+            If Not IsNothing(menuItem) AndAlso menuItem.Selected Then
+                menuIndex = cmGetIndexOfMenu(menuItem)
 
                 Select Case e.KeyData
                     ' The Apps key and Shift+F10 act as a right-click, and Enter acts as a
