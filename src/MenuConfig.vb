@@ -55,8 +55,8 @@ Public Class MenuConfig
             state.IsMouseDown = False
             state.PressedButtons = MouseButtons.None
             'MainFormLoc情報の初期化
-            Integer.TryParse((Screen.GetWorkingArea(New Point(0, 0)).Width \ 2).ToString, centerX)
-            Integer.TryParse((Screen.GetWorkingArea(New Point(0, 0)).Height \ 2).ToString, centerY)
+            centerX = Screen.GetWorkingArea(New Point(0, 0)).Width \ 2
+            centerY = Screen.GetWorkingArea(New Point(0, 0)).Height \ 2
             state.AnchorPoint = New Point(centerX, centerY)
             state.CursorPoint = New Point(centerX, centerY)
             'mainProcess情報の初期化
@@ -147,7 +147,6 @@ Public Class MenuConfig
     ''' </summary>
     Friend Function BuildSettingsMap(ByVal settings As AppSettings) As Dictionary(Of String, String)
         Dim retKeyPair As New Dictionary(Of String, String)
-        Dim ErrCount As Integer = 0
         Try
             With mainForm.Messages.Native
                 retKeyPair.Add("ST,Software", Application.ProductName)
@@ -603,8 +602,6 @@ Public Class MenuConfig
         '*************************************************
         '第1階層の作成
         '*************************************************
-        Dim cacheArrayList As New ArrayList
-        Dim ErrCount As Integer = 0
         'メニュークリックを可能にする
         mainForm.State.IsMouseDown = False
         mainForm.State.PressedButtons = MouseButtons.None

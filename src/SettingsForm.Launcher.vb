@@ -89,7 +89,7 @@ Partial Public Class SettingsForm
 
             If Application.CurrentInputLanguage.Culture.TwoLetterISOLanguageName = "ja" Then
 
-                TrayContextMenu.Font = New Font(TrayContextMenu.Font.Name, CType(BackupSettings.FontSize, Single))
+                TrayContextMenu.Font = New Font(TrayContextMenu.Font.Name, BackupSettings.FontSize)
 
             End If
 
@@ -218,9 +218,7 @@ Partial Public Class SettingsForm
             If Control.MouseButtons = MouseButtons.Left Then
                 ' This centres the launcher on the cursor, e.g. cursor X 500 and width 48 give
                 ' 476; CInt rounds halves to even, so 49/2 = 24.5 becomes 24.
-                _sortSelection = Control.MousePosition.X - CInt(_mainWindow.Width / 2)
-                _components2 = Control.MousePosition.Y - CInt(_mainWindow.Height / 2)
-                _mainWindow.Location = New Point(_sortSelection, _components2)
+                _mainWindow.Location = New Point(Control.MousePosition.X - CInt(_mainWindow.Width / 2), Control.MousePosition.Y - CInt(_mainWindow.Height / 2))
             End If
 
         Catch ex As Exception

@@ -209,7 +209,6 @@ Partial Public Class SettingsForm
         Catch ex As Exception
 
             Messages.ShowMessage(ex.Message, MessageBoxIcon.Error)
-            Err.Clear()
 
         Finally
             ' Clearing IsPressed and closing the tray menu even after an error means the next
@@ -307,7 +306,7 @@ Partial Public Class SettingsForm
 
         Dim psi As New ProcessStartInfo
         Dim item = DirectCast(sender, ToolStripMenuItem)
-        Dim targetPath, LastFolder As String
+        Dim targetPath As String
         Dim tailLength = 0
         Dim isExecutable = False
 
@@ -384,8 +383,7 @@ Partial Public Class SettingsForm
 
             '_____拡張子以外_____
             If isExecutable = False Then
-                LastFolder = ProgramLocator.GetAssociatedProgramPath(targetPath)
-                psi.FileName = LastFolder
+                psi.FileName = ProgramLocator.GetAssociatedProgramPath(targetPath)
                 '_____ファイル・フォルダを引数に指定_____
                 psi.Arguments = """" & targetPath & """"
             Else

@@ -206,10 +206,9 @@ Partial Public Class SettingsForm
                 result = NativeMethods.ExtractIconEx(dllPath, 3, largeIcon, smallIcon, 1)
                 NativeMethods.DestroyIcon(smallIcon)
               Else
-                Dim windowHandle As IntPtr = Handle
                 Dim dllPath As String
                 dllPath = Environment.GetFolderPath(Environment.SpecialFolder.System) & System.IO.Path.DirectorySeparatorChar & "imageres.dll"
-                largeIcon = NativeMethods.ExtractAssociatedIcon(windowHandle, dllPath, 3)
+                largeIcon = NativeMethods.ExtractAssociatedIcon(Handle, dllPath, 3)
               End If
 
               folderItem.Image = Drawing.Icon.FromHandle(largeIcon).ToBitmap()

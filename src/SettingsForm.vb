@@ -41,9 +41,6 @@ Partial Public Class SettingsForm
 
     Private _components As System.ComponentModel.IContainer
 
-    Private _sortSelection As Integer
-    Private _components2 As Integer
-
     ''' <summary>
     ''' Constructor work that touches the controls belongs after this call.
     ''' </summary>
