@@ -104,11 +104,11 @@ Public Class MenuConfig
         'ダークモードフラグを初期化
         settings.DarkModeFlag = False
         'ShowModeの初期化
-        settings.ShowMode = 0
+        settings.ShowMode = SettingsForm.ModeIcon
         'MenuLevelの初期化
         settings.MenuLevel = 7
         'ファイルソートモードを初期化
-        settings.FileSort = 0
+        settings.FileSort = SettingsForm.SortByName
         'MiniIconPointの初期化
         settings.IconPointX = 10 + Screen.PrimaryScreen.WorkingArea.Left
         settings.IconPointY = 10 + Screen.PrimaryScreen.WorkingArea.Top

@@ -160,10 +160,10 @@ Partial Public Class SettingsForm
             End If
 
             '//Tray表示
-            If r.ShowMode = 0 Then
+            If r.ShowMode = ModeIcon Then
                 Me.NotifyIconTray.Visible = False
                 _mainWindow.Show() 'フォームの表示
-            ElseIf r.ShowMode = 1 Then
+            ElseIf r.ShowMode = ModeTasktray Then
                 _mainWindow.Hide()
                 Me.NotifyIconTray.Icon = My.Resources.Normal
                 Me.NotifyIconTray.Visible = True

@@ -34,8 +34,8 @@ Partial Public Class SettingsForm
             LabelFontSize.Location = New Point(LabelFontSizeX, LabelFontSizeY)
             TextBoxFontSize.Location = New Point(BufferCapacity, TextBoxFontSizeY)
 
-            ButtonOK.Location = New Point(ButtonOkX, 516)
-            ButtonCancel.Location = New Point(ButtonCancelX, 516)
+            ButtonOK.Location = New Point(ButtonOkX, ButtonRowTop)
+            ButtonCancel.Location = New Point(ButtonCancelX, ButtonRowTop)
 
             Size = New Size(FormWidth, FormHeight)
 
@@ -138,7 +138,7 @@ Partial Public Class SettingsForm
             ButtonOK.TabIndex = 18
             ButtonCancel.TabIndex = 19
             ButtonRegist.TabIndex = 20
-            ButtonExit.TabIndex = LabelFontSizeX
+            ButtonExit.TabIndex = 21
 
             _optionsForm.TextBoxSerial.TabIndex = 1
             _optionsForm.ButtonOK.TabIndex = 2

@@ -66,7 +66,7 @@ Partial Public Class SettingsForm
         Try
 
             '_____ボタンをnoramlに表示_____ボタンをnoramlに表示_________________
-            If BackupSettings.ShowMode = 1 Then
+            If BackupSettings.ShowMode = ModeTasktray Then
                 NotifyIconTray.Icon = My.Resources.Normal
             Else
                 _mainWindow.ButtonRun.BackgroundImage = My.Resources.Normal.ToBitmap()
@@ -465,7 +465,7 @@ Partial Public Class SettingsForm
                 ' closes the menu instead of opening it again.
                 If State.IsBuildingMenu = True Then
                     ''_____ボタンをnoramlに戻す_____ボタンをnoramlに戻す______________
-                    If BackupSettings.ShowMode = 1 Then
+                    If BackupSettings.ShowMode = ModeTasktray Then
                         NotifyIconTray.Icon = My.Resources.Normal
                     Else
                         _mainWindow.ButtonRun.BackgroundImage = My.Resources.Normal.ToBitmap()
@@ -478,7 +478,7 @@ Partial Public Class SettingsForm
                     ' True closes the menu and clears it.
                     If State.IsPressed = False Then
                         ''_____ボタンをwaitに戻す_____ボタンをwaitに戻す______________
-                        If BackupSettings.ShowMode = 1 Then
+                        If BackupSettings.ShowMode = ModeTasktray Then
                             NotifyIconTray.Icon = My.Resources.Run
                         Else
                             _mainWindow.ButtonRun.BackgroundImage = My.Resources.Run.ToBitmap()
@@ -514,7 +514,7 @@ Partial Public Class SettingsForm
                         TrayContextMenu.ForeColor = SystemColors.ControlText
 
                         State.IsBuildingMenu = False
-                        If BackupSettings.ShowMode = 1 Then
+                        If BackupSettings.ShowMode = ModeTasktray Then
                             NotifyIconTray.Icon = My.Resources.Wait
                         Else
                             _mainWindow.ButtonRun.BackgroundImage = My.Resources.Wait.ToBitmap()
@@ -524,7 +524,7 @@ Partial Public Class SettingsForm
                         TrayContextMenu.Close()
                         State.IsPressed = False
                         ''_____ボタンののアイコンを元に戻す_____
-                        If BackupSettings.ShowMode = 1 Then
+                        If BackupSettings.ShowMode = ModeTasktray Then
                             NotifyIconTray.Icon = My.Resources.Normal
                         Else
                             _mainWindow.ButtonRun.BackgroundImage = My.Resources.Normal.ToBitmap()

@@ -254,7 +254,7 @@ Partial Public Class SettingsForm
 
         ' CheckedChanged also fires on the button being cleared, so only the checked one writes.
         ' FileSort is 0 for name, 1 for type and 2 for date.
-        If RadioButtonName.Checked Then Serial.FileSort = 0
+        If RadioButtonName.Checked Then Serial.FileSort = SortByName
 
     End Sub
 
@@ -263,7 +263,7 @@ Partial Public Class SettingsForm
         ByVal e As System.EventArgs) _
         Handles RadioButtonType.CheckedChanged
 
-        If RadioButtonType.Checked Then Serial.FileSort = 1
+        If RadioButtonType.Checked Then Serial.FileSort = SortByType
 
     End Sub
 
@@ -272,7 +272,7 @@ Partial Public Class SettingsForm
         ByVal e As System.EventArgs) _
         Handles RadioButtonDate.CheckedChanged
 
-        If RadioButtonDate.Checked Then Serial.FileSort = 2
+        If RadioButtonDate.Checked Then Serial.FileSort = SortByDate
 
     End Sub
 
@@ -351,7 +351,7 @@ Partial Public Class SettingsForm
         Try
             ' ShowMode is 0 for the desktop icon and 1 for the task tray. Only the checked button
             ' writes.
-            If RadioButtonModeIcon.Checked Then Serial.ShowMode = 0
+            If RadioButtonModeIcon.Checked Then Serial.ShowMode = ModeIcon
 
         Catch ex As Exception
             Messages.ShowMessage(ex.Message, MessageBoxIcon.Error)
@@ -364,7 +364,7 @@ Partial Public Class SettingsForm
         Handles RadioButtonModeTasktray.CheckedChanged
 
         Try
-            If RadioButtonModeTasktray.Checked Then Serial.ShowMode = 1
+            If RadioButtonModeTasktray.Checked Then Serial.ShowMode = ModeTasktray
 
         Catch ex As Exception
             Messages.ShowMessage(ex.Message, MessageBoxIcon.Error)

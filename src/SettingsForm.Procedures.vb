@@ -78,7 +78,7 @@ Partial Public Class SettingsForm
               ' path array. FileSort 0 and any unknown value sort by name, 1 by extension and 2 by
               ' last write time.
               Select Case BackupSettings.FileSort
-                Case 0
+                Case SortByName
                   If count > 0 Then
                     ReDim Preserve dirPaths(count)
                     ReDim Preserve names(count)
@@ -90,7 +90,7 @@ Partial Public Class SettingsForm
                 '  種類
                 '       
                 '----------------------------------------------------------
-                Case 1
+                Case SortByType
                   If count > 0 Then
                     ReDim Preserve dirPaths(count)
                     ReDim Preserve extensions(count)
@@ -102,7 +102,7 @@ Partial Public Class SettingsForm
                 '  更新日時
                 '       
                 '----------------------------------------------------------
-                Case 2
+                Case SortByDate
                   If count > 0 Then
                     ReDim Preserve dirPaths(count)
                     ReDim Preserve dates(count)
@@ -139,21 +139,21 @@ Partial Public Class SettingsForm
         If IsNothing(dirPaths(0)) = False Then
 
           Select Case BackupSettings.FileSort
-            Case 0
+            Case SortByName
               '----------------------------------------------------------
               '       
               '  ソート：名前
               '       
               '----------------------------------------------------------
               Array.Sort(names, dirPaths)
-            Case 1
+            Case SortByType
               '----------------------------------------------------------
               '       
               '  ソート：種類
               '       
               '----------------------------------------------------------
               Array.Sort(extensions, dirPaths)
-            Case 2
+            Case SortByDate
               '----------------------------------------------------------
               '       
               '  ソート：日付
@@ -291,7 +291,7 @@ Partial Public Class SettingsForm
             If IsHiddenName(System.IO.Path.GetFileName(filePath)) = False Then
 
               Select Case BackupSettings.FileSort
-                Case 0
+                Case SortByName
                   If count > 0 Then
                     ReDim Preserve filePaths(count)
                     ReDim Preserve names(count)
@@ -304,7 +304,7 @@ Partial Public Class SettingsForm
                 '  種類
                 '       
                 '----------------------------------------------------------
-                Case 1
+                Case SortByType
                   If count > 0 Then
                     ReDim Preserve filePaths(count)
                     ReDim Preserve extensions(count)
@@ -317,7 +317,7 @@ Partial Public Class SettingsForm
                 '  日付
                 '       
                 '----------------------------------------------------------
-                Case 2
+                Case SortByDate
                   If count > 0 Then
                     ReDim Preserve filePaths(count)
                     ReDim Preserve dates(count)
@@ -356,21 +356,21 @@ Partial Public Class SettingsForm
         If IsNothing(filePaths(0)) = False Then
 
           Select Case BackupSettings.FileSort
-            Case 0
+            Case SortByName
               '----------------------------------------------------------
               '       
               '  ソート：名前
               '       
               '----------------------------------------------------------
               Array.Sort(names, filePaths)
-            Case 1
+            Case SortByType
               '----------------------------------------------------------
               '       
               '  ソート：種類
               '       
               '----------------------------------------------------------
               Array.Sort(extensions, filePaths)
-            Case 2
+            Case SortByDate
               '----------------------------------------------------------
               '       
               '  ソート：日付
@@ -681,9 +681,9 @@ Partial Public Class SettingsForm
         '----------------------------------------------------------
         '  アイコンモード
         '----------------------------------------------------------
-        If settings.ShowMode = 0 Then
+        If settings.ShowMode = ModeIcon Then
           RadioButtonModeIcon.Checked = True
-        ElseIf settings.ShowMode = 1 Then
+        ElseIf settings.ShowMode = ModeTasktray Then
           RadioButtonModeTasktray.Checked = True
         End If
         '----------------------------------------------------------
@@ -707,21 +707,21 @@ Partial Public Class SettingsForm
           '  名前
           '       
           '----------------------------------------------------------
-          Case 0
+          Case SortByName
             RadioButtonName.Checked = True
           '----------------------------------------------------------
           '       
           '  種類
           '       
           '----------------------------------------------------------
-          Case 1
+          Case SortByType
             RadioButtonType.Checked = True
           '----------------------------------------------------------
           '       
           '  日付
           '       
           '----------------------------------------------------------
-          Case 2
+          Case SortByDate
             RadioButtonDate.Checked = True
           ' Unknown sort values show as Name, which matches how BuildSubMenu sorts them.
           Case Else

@@ -36,17 +36,17 @@ Partial Public Class SettingsForm
 					' Only the key array for the chosen sort grows beside folderPaths, because
 					' Array.Sort needs keys and items of the same length.
 					Select Case BackupSettings.FileSort
-						Case 0
+						Case SortByName
 							ReDim Preserve folderPaths(itemCount)
 							ReDim Preserve names(itemCount)
 							folderPaths(itemCount) = currentFolder.FullName
 							names(itemCount) = currentFolder.Name
-						Case 1
+						Case SortByType
 							ReDim Preserve folderPaths(itemCount)
 							ReDim Preserve extensions(itemCount)
 							folderPaths(itemCount) = currentFolder.FullName
 							extensions(itemCount) = currentFolder.Extension
-						Case 2
+						Case SortByDate
 							ReDim Preserve folderPaths(itemCount)
 							ReDim Preserve dates(itemCount)
 							folderPaths(itemCount) = currentFolder.FullName
@@ -71,13 +71,13 @@ Partial Public Class SettingsForm
 			' Sort items by Extension
 			' Sort items by Date
 			Select Case BackupSettings.FileSort
-				Case 0
+				Case SortByName
 					' Array.Sort with two arrays reorders folderPaths in step with the sorted
 					' keys.
 					Array.Sort(names, folderPaths)
-				Case 1
+				Case SortByType
 					Array.Sort(extensions, folderPaths)
-				Case 2
+				Case SortByDate
 					Array.Sort(dates, folderPaths)
 					' Dates sort ascending, so reversing the paths lists the newest first. The
 					' dates array itself is not reversed, but only the paths are used after this.
@@ -169,17 +169,17 @@ Partial Public Class SettingsForm
 					If IsHiddenName(System.IO.Path.GetFileName(filePath)) Then Continue For
 
 					Select Case BackupSettings.FileSort
-						Case 0
+						Case SortByName
 							ReDim Preserve filePaths(itemCount)
 							ReDim Preserve names(itemCount)
 							filePaths(itemCount) = currentFile.FullName
 							names(itemCount) = currentFile.Name
-						Case 1
+						Case SortByType
 							ReDim Preserve filePaths(itemCount)
 							ReDim Preserve extensions(itemCount)
 							filePaths(itemCount) = currentFile.FullName
 							extensions(itemCount) = currentFile.Extension
-						Case 2
+						Case SortByDate
 							ReDim Preserve filePaths(itemCount)
 							ReDim Preserve dates(itemCount)
 							filePaths(itemCount) = currentFile.FullName
@@ -200,11 +200,11 @@ Partial Public Class SettingsForm
 			Next
 
 			Select Case BackupSettings.FileSort
-				Case 0
+				Case SortByName
 					Array.Sort(names, filePaths)
-				Case 1
+				Case SortByType
 					Array.Sort(extensions, filePaths)
-				Case 2
+				Case SortByDate
 					Array.Sort(dates, filePaths)
 					Array.Reverse(filePaths)
 				Case Else

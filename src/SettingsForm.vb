@@ -12,12 +12,12 @@ Partial Public Class SettingsForm
     ''' These sort codes and the display-mode codes below are Friend, so other classes in the
     ''' assembly can compare against them, and renumbering one changes its meaning for all of them.
     ''' </summary>
-    Friend Const SortByType = 0
-    Friend Const SortByDate = 1
-    Friend Const SortByName = 2
+    Friend Const SortByName = 0
+    Friend Const SortByType = 1
+    Friend Const SortByDate = 2
 
-    Friend Const ModeTasktray = 0
-    Friend Const ModeIcon = 1
+    Friend Const ModeIcon = 0
+    Friend Const ModeTasktray = 1
 
     Friend Native As NativeMethods
     Friend Messages As AppHelper
