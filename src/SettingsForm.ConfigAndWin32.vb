@@ -14,7 +14,6 @@ Partial Public Class SettingsForm
     ''------------------------------------------------------------
     ''<history>
     ''2023/09/23 新規作成
-    ''2025/07/09 会話調
     ''------------------------------------------------------------
     Private Function ApplySettings(ByRef r As MenuConfig.AppSettings, ByVal saveToFile As Boolean) As Boolean
 
@@ -234,7 +233,6 @@ Partial Public Class SettingsForm
     '------------------------------------------------------------
     '<history>
     '2023/09/09 新規作成
-    '2025/07/09 会話調
     '------------------------------------------------------------
     Private Function AddHandle(ByVal hMonitor As IntPtr, ByVal Index As Integer) As Boolean
 
@@ -271,7 +269,6 @@ Partial Public Class SettingsForm
     '------------------------------------------------------------
     '<history>
     '2023/09/09 新規作成
-    '2025/07/09 会話調
     '------------------------------------------------------------
     Protected Friend Sub DetectDpiScale()
 

@@ -4,10 +4,6 @@ Imports IWshRuntimeLibrary
 Partial Public Class SettingsForm
     Inherits System.Windows.Forms.Form
 
-#Region "Var"
-
-#End Region
-
 #Region "Exit"
 
     Private Sub ExitProgram(sender As Object, e As EventArgs) Handles ButtonExit.Click
