@@ -449,8 +449,8 @@ Partial Public Class SettingsForm
 
         Dim hwnd As IntPtr
         Try
-            ' &H312 is WM_HOTKEY. WParam carries the hotkey id, which must match the State.HotKeyId
-            ' id that ExitProgram releases.
+            ' &H312 is WM_HOTKEY. WParam carries the hotkey id, which must match State.HotKeyId,
+            ' the id that ExitProgram releases.
             If m.Msg = &H312 And m.WParam.ToInt64 = State.HotKeyId Then
                 Call CloseProgramMenu()
 
